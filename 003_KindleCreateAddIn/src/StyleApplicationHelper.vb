@@ -1,0 +1,46 @@
+Imports Word = Microsoft.Office.Interop.Word
+
+Public Class StyleApplicationHelper
+
+    Private _mApp As Word.Application
+    Private _mDocument As Word.Document
+    Private _mSelection As Word.Selection
+
+    Sub New(app As Word.Application, document As Word.Document, selection As Word.Selection)
+        _mApp = app
+        _mDocument = document
+        _mSelection = selection
+    End Sub
+
+    Private Function isEndOfDocument(selectedRange As Word.Range) As Boolean
+        Return (selectedRange.End = _mDocument.Range.End)
+    End Function
+
+    Private Sub styleNotFound(styleName As String)
+        MetricManager.logMetric("StyleNotFound-" & styleName, "")
+    End Sub
+
+    Private Sub extendSelectedRange(selectedRange As Word.Range, paraCount As Integer)
+        If IsNothing(selectedRange) Then
+            Return
+        End If
+        Dim firstParaRange As Word.Range = selectedRange.Paragraphs(1).Range
+        Dim compareRange As Word.Range = selectedRange.Paragraphs(paraCount).Range
+        If Not IsNothing(firstParaRange) AndAlso Not selectedRange.Start = firstParaRange.Start Then
+            selectedRange.Start = firstParaRange.Start
+        End If
+        If Not IsNothing(firstParaRange) AndAlso selectedRange.End < compareRange.End Then
+            selectedRange.End = compareRange.End
+        End If
+    End Sub
+
+    Private Sub removeSpacesAfterParagraphBreak(range As Word.Range)
+        Dim replaceText = Common.LEADING_SPACES_AND_TABS
+        KindleAddInUtility.findAndReplace(range, replaceText, Common.PARAGRAPH_BREAK_CHARACTER)
+    End Sub
+
+    Private Sub removeSpacesBeforeParagraphBreak(range As Word.Range)
+        Dim replaceText = Common.TRAILING_SPACES_AND_TABS
+        KindleAddInUtility.findAndReplace(range, replaceText, Common.PARAGRAPH_BREAK_CHARACTER)
+    End Sub
+End Class

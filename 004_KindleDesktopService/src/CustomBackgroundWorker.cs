@@ -1,0 +1,54 @@
+namespace KindleDesktopService
+{
+    using KindleDesktopService.Models;
+    using System;
+    using System.Reflection;
+    using System.Timers;
+
+    /// <summary>
+    /// Loads a plugin method by reflection and calls it on a timer for one app.
+    /// </summary>
+    public class CustomBackgroundWorker
+    {
+        private AppModel m_appModel;
+
+        private CustomAssemblyModel m_customAssemblyModel;    
+
+        public CustomBackgroundWorker(CustomAssemblyModel customAsseemblyModel, AppModel appModel)
+        {
+            m_appModel = appModel;
+            m_customAssemblyModel = customAsseemblyModel;
+        }
+
+        public void configureBackgroundWorker()
+        {
+            // The path is expanded and written back to the model before loading.
+            m_customAssemblyModel.AssemblyPath = Environment.ExpandEnvironmentVariables(m_customAssemblyModel.AssemblyPath);
+            Assembly assembly = Assembly.LoadFile(m_customAssemblyModel.AssemblyPath);
+            Type mytype = assembly.GetType(m_customAssemblyModel.ClassType);
+            // The method is found by name only, and it is invoked as static with one string
+            // argument.
+            MethodInfo method = mytype.GetMethod(m_customAssemblyModel.MethodName);
+            System.Timers.Timer m_timerObj = TimerThreadPool.getTimerThread((long)(m_customAssemblyModel.ActionInterval));
+            m_timerObj.Elapsed += delegate (object sender, ElapsedEventArgs e) { timer_Elapsed(sender, e, method); };
+        }
+
+        private void timer_Elapsed(object sender, ElapsedEventArgs e, MethodInfo method)
+        {
+            // Passes the registry CU_SID as the only argument, so RegistryConfig must be set.
+            object functionCallResult = method.Invoke(null, new string[] { m_appModel.RegistryConfig.CU_SID });
+            string assemblyDetails=string.Empty;
+            if (m_appModel != null)
+            {
+                assemblyDetails += m_appModel.getAppId() + "-" + m_appModel.getAppVersion() + "-";
+            }
+            assemblyDetails += m_customAssemblyModel.ClassType + "-" + m_customAssemblyModel.MethodName;
+            // Only METRIC actions record the result; LOG actions call the method and discard the
+            // result.
+            if (m_customAssemblyModel.ServiceAction.Equals(CustomAssemblyModel.SERVICE_ACTION.METRIC))
+            {
+                KindleDesktopService.ServiceCore.MetricsProcessor.logMetric(new KindleDesktopService.ServiceCore.Metric(assemblyDetails, functionCallResult.ToString(), ""));
+            }
+        }
+    }
+}
