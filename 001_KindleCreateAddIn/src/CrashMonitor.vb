@@ -14,8 +14,8 @@ Public Class CrashMonitor
         Dim module_name As String
         Dim i As Integer
 
-        ' An empty machine name opens the local HKEY_USERS.
-        Users = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(RegistryHive.Users, String.Empty)
+        ' Registry.Users is the local HKEY_USERS.
+        Users = Microsoft.Win32.Registry.Users
 
         If IsNothing(Users) Then
             'There was an error accessing the Users portion of the registry

@@ -40,7 +40,7 @@ Public Class ConfigGenerator
         cmModel.AssemblyPath = Path.Combine(AppConfig.SERVICE_ROOT_FOLDER, "kca_cm.dll")
         cmModel.ClassType = "KindleCreateAddIn.CrashMonitor"
         cmModel.MethodName = "isAppDisabled"
-        cmModel.ServiceAction = CustomAssemblyModel.SERVICE_ACTION.EXIT
+        cmModel.ServiceAction = CustomAssemblyModel.SERVICE_ACTION.METRIC
         ' 3,600,000 ms is one hour between crash-monitor checks.
         cmModel.ActionInterval = 3600000
         crashMonitorModel.Add(cmModel)

@@ -43,7 +43,7 @@ Public Class ConfigGenerator
         ' matching change here.
         crashMonitorAssembly.ClassType = "KindleCreateAddIn.CrashMonitor"
         crashMonitorAssembly.MethodName = "isAppDisabled"
-        crashMonitorAssembly.ServiceAction = KindleDesktopService.Models.CustomAssemblyModel.SERVICE_ACTION.ADD_ON_ACTION
+        crashMonitorAssembly.ServiceAction = KindleDesktopService.Models.CustomAssemblyModel.SERVICE_ACTION.METRIC
         crashMonitorAssembly.ActionInterval = 3600000
 
         l_CustomAssemblyList.Add(crashMonitorAssembly)

@@ -9,7 +9,7 @@ Public Class CrashMonitor
   ''' or an empty value list returns false.
   ''' </summary>
   Private Shared Function checkRegistryEntry(ByVal userSID As String, ByVal wordVersion As String) As Boolean
-        Dim baseKey As RegistryKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.Users, String.Empty)
+        Dim baseKey As RegistryKey = Registry.Users
 
         If IsNothing(baseKey) Then
             Return False

@@ -34,7 +34,7 @@ namespace KindleDesktopService.ServiceCore
             m_contentTypeHeaderValue = "application/octet-stream";
             m_contentType = "Text/Plain";
             m_requestMethod = WebRequestMethods.Http.Post;
-            DET_HOST = "https://uploads.example";
+            DET_HOST = System.Configuration.ConfigurationManager.AppSettings["UploadsHost"] ?? "https://uploads.example";
             DET_DSN_NAME = "kca";
             DET_DEVICE_TYPE = "DEVICE_TYPE_ID";
             // Request timeout of 120000 ms, two minutes.
@@ -87,6 +87,8 @@ namespace KindleDesktopService.ServiceCore
                 ThreadPool.RegisterWaitForSingleObject(asyncResult.AsyncWaitHandle,
                                         new WaitOrTimerCallback(TimeoutCallback), request, m_requestTimeOut, true);
 
+                // The callback stores the response; wait for it (or the timeout) before reading it.
+                SpinWait.SpinUntil(() => reqState.response != null, m_requestTimeOut);
                 HttpWebResponse httpWebResponse = (HttpWebResponse)reqState.response;
                 // The local file is deleted only on HTTP 200, so other responses leave it to be
                 // sent on a later run.
@@ -100,6 +102,8 @@ namespace KindleDesktopService.ServiceCore
                     File.Delete(file);
                     // Success
                 }
+                // Closing frees the connection for the next upload.
+                httpWebResponse.Close();
             }
             catch (Exception e)
             {

@@ -42,7 +42,7 @@ namespace KindleDesktopService.ServiceCore
         /// </summary>
         public static readonly string TRUNCATE_QUERY = "DELETE FROM " + TABLE_NAME + " WHERE " + KEY_COLUMN + " IN (" + SELECT_ID_QUERY + ")";
 
-        public static readonly string METRICS_URL = "https://metrics.example/1/action";
+        public static readonly string METRICS_URL = System.Configuration.ConfigurationManager.AppSettings["MetricsUrl"] ?? "https://metrics.example/1/action";
         public static readonly string METRICS_SUFFIX = "?marketplaceId=MARKETPLACE_ID&requestId=kindleservice-request-id&session=kindleservice_";
     }
 }

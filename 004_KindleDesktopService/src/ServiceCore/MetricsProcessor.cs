@@ -17,7 +17,7 @@ namespace KindleDesktopService.ServiceCore
         private static int kFirsKey = 115;
         private static int kSecondKey = 107;
 
-        private static AppData appData = AppContext.getAppData();
+        private static AppData appData = KindleDesktopService.AppContext.getAppData();
 
         private static System.Timers.Timer metricsTimer;
 
