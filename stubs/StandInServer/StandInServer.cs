@@ -45,10 +45,14 @@ static class StandInServer
         if (request.HttpMethod == "POST")
         {
             string key = Path.GetFileName(request.QueryString["key"] ?? "upload");
-            using (FileStream file = File.Create(Path.Combine(store, key)))
+            // Written under another name first, so that a stored file is always whole.
+            string part = Path.Combine(store, key + ".part");
+            using (FileStream file = File.Create(part))
             {
                 request.InputStream.CopyTo(file);
             }
+            File.Delete(Path.Combine(store, key));
+            File.Move(part, Path.Combine(store, key));
             Reply(context, 200, Encoding.UTF8.GetBytes("stored " + key));
         }
         else if (path.StartsWith("/metrics/"))
