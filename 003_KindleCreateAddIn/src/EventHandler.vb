@@ -1,7 +1,7 @@
 Public Class EventHandler
     Inherits Object
 
-    Private LOG As KindleCreateAddIn.KCALogger
+    Private LOG As Global.KindleCreateAddIn.KCALogger
 
     Public WithEvents App As Microsoft.Office.Interop.Word.Application
 

@@ -7,7 +7,7 @@ Public Class Metric
     Private _metricValue As String
     Private _bookId As String
 
-    Public Sub New(metricName As String, metricValue As String, bookId As String)
+    Public Sub New(metricName As String, Optional metricValue As String = "", Optional bookId As String = "")
         _metricName = metricName
         _metricValue = metricValue
         _bookId = bookId
