@@ -192,7 +192,7 @@ Public Class KindleAddInUtility
             ' The response stream is opened only to prove the host is reachable and is disposed at
             ' once. Any exception counts as offline.
             Using client = New WebClient()
-                Using stream = client.OpenRead("http://www.google.com")
+                Using stream = client.OpenRead(Common.ONLINE_CHECK_URL)
                     Return True
                 End Using
             End Using
@@ -578,5 +578,22 @@ Public Class KindleAddInUtility
             MsgBox(NOT_CONNECTED)
         End If
     End Sub
+
+    ''' <summary>
+    ''' True when a paragraph of the active document carries the style.
+    ''' </summary>
+    Public Shared Function checkStyleExistence(styleName As String) As Boolean
+        Dim doc As Word.Document = GetActiveDocument()
+        If IsNothing(doc) Then
+            Return False
+        End If
+        For Each para As Word.Paragraph In doc.Paragraphs
+            Dim paraStyle As Word.Style = para.Style
+            If Not IsNothing(paraStyle) AndAlso paraStyle.NameLocal = styleName Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
 
 End Class

@@ -1279,4 +1279,151 @@ PROC_EXIT:
         End If
     End Sub
 
+    ''' <summary>
+    ''' Puts the named building block of the attached template on a new page at the cursor, after
+    ''' clearing the breaks that stand before it.
+    ''' </summary>
+    Public Sub insertBuildingBlock(ByVal buildingBlockName As String)
+        On Error GoTo PROC_ERR
+
+        MetricManager.logMetric(Common.METRIC_USER_ACTION + "-InsertPage-" + buildingBlockName, "")
+        Dim wordApplication As Microsoft.Office.Interop.Word.Application = KindleAddInUtility.GetApplicationObject()
+        Dim activeDoc As Microsoft.Office.Interop.Word.Document = KindleAddInUtility.GetActiveDocument()
+        Dim selection As Microsoft.Office.Interop.Word.Selection = KindleAddInUtility.GetSelection()
+        If (IsNothing(wordApplication) OrElse IsNothing(activeDoc) OrElse IsNothing(selection)) Then
+            Exit Sub
+        End If
+
+        Dim undoActiveSection As UndoRecord = wordApplication.UndoRecord
+        undoActiveSection.StartCustomRecord(buildingBlockName)
+        Dim template As Template = activeDoc.AttachedTemplate
+        Dim block As BuildingBlock = template.BuildingBlockEntries.Item(buildingBlockName)
+        clearPreviousSectionBreaksAndPageBreaks(selection)
+        block.Insert(selection.Range, True)
+        If (buildingBlockName = Common.TABLE_OF_CONTENTS_PAGE) Then
+            activeDoc.TablesOfContents.Add(selection.Range)
+        End If
+        undoActiveSection.EndCustomRecord()
+
+PROC_ERR:
+        If (Trim(Err.Description) <> "") Then
+            MetricManager.logMetric("ERROR", Err.Description)
+        End If
+    End Sub
+
+    Public Sub insertSectionBreakForBuildingBlock(ByVal selection As Microsoft.Office.Interop.Word.Selection)
+        insertSectionBreak(selection)
+    End Sub
+
+    ''' <summary>
+    ''' Attaches the template file of the type and trim size from the program folder, copies its
+    ''' styles into the document and records the theme.
+    ''' </summary>
+    Public Sub applyTemplate(ByVal templateType As String, ByVal trimSize As String)
+        Dim activeDoc As Microsoft.Office.Interop.Word.Document = KindleAddInUtility.GetActiveDocument()
+        If (IsNothing(activeDoc)) Then
+            Exit Sub
+        End If
+        Try
+            activeDoc.AttachedTemplate = Path.Combine(KindleAddInUtility.getProgramFolder(), KindleAddInUtility.getTemplateName(templateType, trimSize))
+            activeDoc.UpdateStyles()
+            KindleAddInUtility.changeThemeProperty(templateType)
+            Kindle_Tab.setCurrentTemplate(templateType)
+            Kindle_Tab.setCurrentTrimSize(trimSize)
+        Catch ex As Exception
+            MetricManager.logMetric("ERROR", ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Book title on odd pages and author name on even pages, from the section of the first page or
+    ''' chapter title on (the first section when there is none).
+    ''' </summary>
+    Public Sub insertHeader()
+        MetricManager.logMetric(Common.METRIC_USER_ACTION + "-InsertHeader", "")
+        If Not checkHeaderStyleExistence() Then
+            Exit Sub
+        End If
+        Dim authorName As String = "", bookTitle As String = ""
+        Dim startPageNumber As Integer = 1, startSectionNumber As Integer = 1
+        Dim pageNumberStartOccurenceFound As Boolean = False
+        getHeaderAndFooterText(authorName, bookTitle, startPageNumber, startSectionNumber, pageNumberStartOccurenceFound)
+
+        Dim wordApplication As Microsoft.Office.Interop.Word.Application = KindleAddInUtility.GetApplicationObject()
+        Dim undoActiveSection As UndoRecord = wordApplication.UndoRecord
+        undoActiveSection.StartCustomRecord("Insert Header")
+        clearExistingHeadersAndFooters(True, False)
+        Dim doc As Document = KindleAddInUtility.GetActiveDocument()
+        Dim section As Section = doc.Sections(startSectionNumber)
+        For index As Integer = startSectionNumber To doc.Sections.Count
+            doc.Sections(index).PageSetup.OddAndEvenPagesHeaderFooter = -1
+        Next
+        Dim primaryHeader As HeaderFooter = section.Headers(WdHeaderFooterIndex.wdHeaderFooterPrimary)
+        Dim evenPageHeader As HeaderFooter = section.Headers(WdHeaderFooterIndex.wdHeaderFooterEvenPages)
+        primaryHeader.LinkToPrevious = False
+        evenPageHeader.LinkToPrevious = False
+        If KindleAddInUtility.isValidBookTitle(bookTitle) Then
+            primaryHeader.Range.Text = bookTitle
+        End If
+        If KindleAddInUtility.isValidAuthorName(authorName) Then
+            evenPageHeader.Range.Text = authorName
+        End If
+        undoActiveSection.EndCustomRecord()
+    End Sub
+
+    ''' <summary>
+    ''' Page numbers from 1 on odd and even pages, from the section of the first page or chapter
+    ''' title on.
+    ''' </summary>
+    Public Sub insertFooter()
+        MetricManager.logMetric(Common.METRIC_USER_ACTION + "-InsertFooter", "")
+        If Not checkStartPageStyleForHeaderAndFooterExistence() Then
+            Exit Sub
+        End If
+        Dim startPageNumber As Integer = 1, startSectionNumber As Integer = 1
+        Dim pageNumberStartOccurenceFound As Boolean = False
+        getFooterFirstOccurence(startPageNumber, startSectionNumber, pageNumberStartOccurenceFound)
+
+        Dim wordApplication As Microsoft.Office.Interop.Word.Application = KindleAddInUtility.GetApplicationObject()
+        Dim undoActiveSection As UndoRecord = wordApplication.UndoRecord
+        undoActiveSection.StartCustomRecord("Insert Footer")
+        clearExistingHeadersAndFooters(False, True)
+        Dim doc As Document = KindleAddInUtility.GetActiveDocument()
+        Dim section As Section = doc.Sections(startSectionNumber)
+        For Each index As WdHeaderFooterIndex In {WdHeaderFooterIndex.wdHeaderFooterPrimary, WdHeaderFooterIndex.wdHeaderFooterEvenPages}
+            Dim footer As HeaderFooter = section.Footers(index)
+            footer.LinkToPrevious = False
+            footer.PageNumbers.RestartNumberingAtSection = True
+            footer.PageNumbers.StartingNumber = 1
+            footer.PageNumbers.Add()
+        Next
+        undoActiveSection.EndCustomRecord()
+    End Sub
+
+    ''' <summary>
+    ''' True when a selected paragraph's font or format differs from the style it carries, by the
+    ''' same rules as hasOverridesForKindleStyles (a drop cap excuses bold, size and line spacing in
+    ''' the chapter first paragraph).
+    ''' </summary>
+    Public Function hasFormatting(ByVal selection As Microsoft.Office.Interop.Word.Selection, ByVal styleName As String) As Boolean
+        Dim doc As Document = KindleAddInUtility.GetActiveDocument()
+        Dim stl As Word.Style = doc.Styles(styleName)
+        Dim stlFont As Word.Font = stl.Font
+        For Each para As Word.Paragraph In selection.Paragraphs
+            Dim objFont As Word.Font = para.Range.Font
+            Dim dropCapExcuses As Boolean = styleName.Equals(StyleConstants.KCHAPTER_FIRST_PARAGRAPH) AndAlso para.DropCap.Position <> WdDropPosition.wdDropNone
+            If (objFont.Bold <> stlFont.Bold OrElse objFont.Size <> stlFont.Size OrElse para.Format.LineSpacing <> stl.ParagraphFormat.LineSpacing) AndAlso Not dropCapExcuses Then
+                Return True
+            End If
+            If objFont.Italic <> stlFont.Italic OrElse objFont.Underline <> stlFont.Underline OrElse
+                para.Range.HighlightColorIndex <> Word.WdColorIndex.wdAuto OrElse para.Format.Alignment <> stl.ParagraphFormat.Alignment Then
+                Return True
+            End If
+            If objFont.Name <> stlFont.Name AndAlso styleName <> StyleConstants.KSEPARATOR Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
 End Module

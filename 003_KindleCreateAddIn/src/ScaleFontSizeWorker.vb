@@ -122,4 +122,7 @@ Partial Public Class ScaleFontSizeWorker
         optimizationStatus.CloseForm()
     End Sub
 
+    Private Sub updateParasCount()
+        parasCount = KindleAddInUtility.GetActiveDocument().Paragraphs.Count
+    End Sub
 End Class

@@ -43,4 +43,27 @@ Public Class StyleApplicationHelper
         Dim replaceText = Common.TRAILING_SPACES_AND_TABS
         KindleAddInUtility.findAndReplace(range, replaceText, Common.PARAGRAPH_BREAK_CHARACTER)
     End Sub
+    ''' <summary>
+    ''' Styles whole paragraphs: the selection grows to the paragraphs it touches (a first-paragraph
+    ''' style takes only the first), spaces and tabs around their marks go (the document's last mark
+    ''' stays as it is), then the style is applied. A style the document lacks is only logged.
+    ''' </summary>
+    Public Sub applyStyleToSelectedParagraphs(styleName As String)
+        Dim selectedRange As Word.Range = _mSelection.Range
+        Dim paraCount As Integer = selectedRange.Paragraphs.Count
+        If KindleAddInUtility.isFirstParagraphStyle(styleName) Then
+            selectedRange = selectedRange.Paragraphs(1).Range
+            paraCount = 1
+        End If
+        extendSelectedRange(selectedRange, paraCount)
+        removeSpacesAfterParagraphBreak(selectedRange)
+        If Not isEndOfDocument(selectedRange) Then
+            removeSpacesBeforeParagraphBreak(selectedRange)
+        End If
+        Try
+            selectedRange.Style = _mDocument.Styles(styleName)
+        Catch ex As Exception
+            styleNotFound(styleName)
+        End Try
+    End Sub
 End Class

@@ -7,7 +7,7 @@ namespace KindleDesktopService
     /// </summary>
     static class Constants
     {
-        // Written by NLog (NLog.config names the same path).
+        // Written by NLog (KindleDesktopService.exe.nlog names the same path).
         public static readonly string SERVICE_LOGS_FILE = Path.Combine(AppConfig.SERVICE_ROOT_FOLDER, "logs", "KindleDesktopService.log");
         public static readonly string SERVICE_UPLOADS_FOLDER = Path.Combine(AppConfig.SERVICE_ROOT_FOLDER, "uploads");
     }

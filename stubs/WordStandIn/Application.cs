@@ -166,12 +166,13 @@ namespace Microsoft.Office.Interop.Word
                 if (f[0] == "style")
                 {
                     Style s = new Style(f[1]);
-                    s.Font.Name = f[2];
-                    s.Font.Size = float.Parse(f[3], System.Globalization.CultureInfo.InvariantCulture);
-                    s.Font.Bold = int.Parse(f[4]);
-                    s.Font.Italic = int.Parse(f[5]);
-                    s.ParagraphFormat.Alignment = int.Parse(f[6]);
-                    s.ParagraphFormat.LineSpacing = float.Parse(f[7], System.Globalization.CultureInfo.InvariantCulture);
+                    System.Globalization.CultureInfo inv = System.Globalization.CultureInfo.InvariantCulture;
+                    s.props.FontName = f[2];
+                    s.props.Size = float.Parse(f[3], inv);
+                    s.props.Bold = int.Parse(f[4]);
+                    s.props.Italic = int.Parse(f[5]);
+                    s.props.Alignment = int.Parse(f[6]);
+                    s.props.LineSpacing = float.Parse(f[7], inv);
                     s.OutlineLevel = int.Parse(f[8]);
                     t.StyleList.Add(s);
                 }
@@ -206,22 +207,29 @@ namespace Microsoft.Office.Interop.Word
                 else if (f[0] == "property" && f.Length == 3) ((Microsoft.Office.Core.DocumentProperties)doc.CustomDocumentProperties).Add(f[1], false, Microsoft.Office.Core.MsoDocProperties.msoPropertyTypeString, f[2]);
                 else lines.Add(f.Length >= 3 ? new[] { f[0], f[1], string.Join("|", f.Skip(2)) } : new[] { null, null, line });
             }
-            Range end = doc.Content;
+            if (lines.Count == 0) return;
+            StringBuilder text = new StringBuilder();
+            doc.paras.Clear();
             foreach (string[] l in lines)
             {
-                int at = doc.text.Length - 1;
+                ParaProps p = new ParaProps();
                 if (l[2] == "<<section>>" || l[2] == "<<page>>")
                 {
-                    doc.replace(at, at, "\f", l[2] == "<<section>>");
-                    continue;
+                    text.Append('\f');
+                    doc.breaks.Add(l[2] == "<<section>>");
+                    if (l[2] == "<<section>>") doc.sections.Add(new Section(doc));
                 }
-                doc.replace(at, at, l[2] + "\r");
-                ParaProps p = doc.paras[doc.paragraphIndexAt(at)];
-                if (l[0] != null && doc.Styles.find(l[0]) != null) doc.applyStyle(p, l[0]);
-                if (!string.IsNullOrEmpty(l[1])) p.Size = float.Parse(l[1], System.Globalization.CultureInfo.InvariantCulture);
+                else
+                {
+                    text.Append(l[2]).Append('\r');
+                    if (l[0] != null && doc.Styles.find(l[0]) != null) doc.applyStyle(p, l[0]);
+                    if (!string.IsNullOrEmpty(l[1])) p.Size = float.Parse(l[1], System.Globalization.CultureInfo.InvariantCulture);
+                }
+                doc.paras.Add(p);
             }
-            // The empty paragraph that a new document starts with goes, unless the file was empty.
-            if (lines.Count > 0) doc.replace(doc.text.Length - 1, doc.text.Length, "");
+            // A document ends with a paragraph mark.
+            if (text[text.Length - 1] == '\f') { text.Append('\r'); doc.paras.Add(new ParaProps()); }
+            doc.text = text;
         }
 
         public static void Write(Document doc, string path)

@@ -52,6 +52,7 @@ namespace Microsoft.Office.Interop.Word
             Saved = true;
             FullName = "Document1";
             template = new Template("Normal.dotm");
+            BuiltInDocumentProperties.set("Template", template.Name);
         }
 
         public Styles Styles { get; private set; }
@@ -104,16 +105,10 @@ namespace Microsoft.Office.Interop.Word
             {
                 throw new System.Runtime.InteropServices.COMException("The requested style does not exist: " + name);
             }
+            ParaProps from = style.props;
             p.Style = style.NameLocal;
-            p.FontName = style.Font.Name;
-            p.Size = style.Font.Size;
-            p.Bold = style.Font.Bold;
-            p.Italic = style.Font.Italic;
-            p.Underline = style.Font.Underline;
-            p.Color = style.Font.TextColor.RGB;
-            p.Highlight = WdColorIndex.wdAuto;
-            p.LineSpacing = style.ParagraphFormat.LineSpacing;
-            p.Alignment = style.ParagraphFormat.Alignment;
+            p.FontName = from.FontName; p.Size = from.Size; p.Bold = from.Bold; p.Italic = from.Italic; p.Underline = from.Underline;
+            p.Color = from.Color; p.Highlight = WdColorIndex.wdAuto; p.LineSpacing = from.LineSpacing; p.Alignment = from.Alignment;
         }
 
         public void CheckSpelling() { }
@@ -261,6 +256,8 @@ namespace Microsoft.Office.Interop.Word
                     breaks.RemoveAt(fi);
                 }
             }
+            // Marks that the edit puts back take the properties of those it removed, in order.
+            List<ParaProps> removed = paras.GetRange(pi, removedMarks);
             paras.RemoveRange(pi, removedMarks);
             if (paras.Count == 0 || pi >= paras.Count) paras.Insert(Math.Min(pi, paras.Count), (paras.Count > 0 ? paras[paras.Count - 1] : new ParaProps()).Clone());
             text.Remove(start, end - start);
@@ -270,7 +267,8 @@ namespace Microsoft.Office.Interop.Word
             {
                 if (isMark(c))
                 {
-                    paras.Insert(insertIndex, paras[insertIndex].Clone());
+                    int k = insertIndex - pi;
+                    paras.Insert(insertIndex, k < removed.Count ? removed[k] : paras[insertIndex].Clone());
                     insertIndex++;
                 }
                 if (c == '\f')

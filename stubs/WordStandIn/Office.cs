@@ -18,6 +18,7 @@ namespace Microsoft.Office.Core
         internal DocumentProperty(DocumentProperties owner, string name) { this.owner = owner; Name = name; }
         public string Name { get; private set; }
         public object Value { get { return owner.values[Name]; } set { owner.values[Name] = value; } }
+        public void Delete() { owner.values.Remove(Name); }
     }
 
     public class DocumentProperties : IEnumerable

@@ -271,26 +271,20 @@ namespace Microsoft.Office.Interop.Word
     public class Font
     {
         internal const int Undefined = 9999999;
-        private readonly Document doc;
-        private readonly int start, end;
+        private readonly Func<IEnumerable<ParaProps>> parts;
 
-        internal Font(Document doc, int start, int end)
-        {
-            this.doc = doc;
-            this.start = start;
-            this.end = end;
-        }
+        internal Font(Document doc, int start, int end) { parts = () => doc.parasIn(start, end); }
+        internal Font(ParaProps props) { parts = () => new[] { props }; }
 
         private T get<T>(Func<ParaProps, T> read, T mixed)
         {
-            List<T> values = doc.parasIn(start, end).Select(read).Distinct().ToList();
+            List<T> values = parts().Select(read).Distinct().ToList();
             return values.Count == 1 ? values[0] : mixed;
         }
 
         private void set(Action<ParaProps> write)
         {
-            foreach (ParaProps p in doc.parasIn(start, end)) write(p);
-            doc.Saved = false;
+            foreach (ParaProps p in parts()) write(p);
         }
 
         public string Name { get { return get(p => p.FontName, ""); } set { set(p => p.FontName = value); } }
@@ -302,7 +296,7 @@ namespace Microsoft.Office.Interop.Word
         {
             get
             {
-                List<int> colors = doc.parasIn(start, end).Select(p => p.Color).Distinct().ToList();
+                List<int> colors = parts().Select(p => p.Color).Distinct().ToList();
                 if (colors.Count != 1) throw new NotImplementedException("The range holds several colours.");
                 return new ColorFormat(colors[0]);
             }
@@ -323,26 +317,21 @@ namespace Microsoft.Office.Interop.Word
 
     public class ParagraphFormat
     {
-        private readonly Document doc;
-        private readonly int start, end;
+        private readonly Func<IEnumerable<ParaProps>> parts;
 
-        internal ParagraphFormat(Document doc, int start, int end)
-        {
-            this.doc = doc;
-            this.start = start;
-            this.end = end;
-        }
+        internal ParagraphFormat(Document doc, int start, int end) { parts = () => doc.parasIn(start, end); }
+        internal ParagraphFormat(ParaProps props) { parts = () => new[] { props }; }
 
         public float LineSpacing
         {
-            get { List<float> v = doc.parasIn(start, end).Select(p => p.LineSpacing).Distinct().ToList(); return v.Count == 1 ? v[0] : Font.Undefined; }
-            set { foreach (ParaProps p in doc.parasIn(start, end)) p.LineSpacing = value; }
+            get { List<float> v = parts().Select(p => p.LineSpacing).Distinct().ToList(); return v.Count == 1 ? v[0] : Font.Undefined; }
+            set { foreach (ParaProps p in parts()) p.LineSpacing = value; }
         }
 
         public int Alignment
         {
-            get { List<int> v = doc.parasIn(start, end).Select(p => p.Alignment).Distinct().ToList(); return v.Count == 1 ? v[0] : Font.Undefined; }
-            set { foreach (ParaProps p in doc.parasIn(start, end)) p.Alignment = value; }
+            get { List<int> v = parts().Select(p => p.Alignment).Distinct().ToList(); return v.Count == 1 ? v[0] : Font.Undefined; }
+            set { foreach (ParaProps p in parts()) p.Alignment = value; }
         }
     }
 
@@ -381,20 +370,31 @@ namespace Microsoft.Office.Interop.Word
             if (FindText != null) Text = FindText.ToString();
             if (MatchWildcards != null) this.MatchWildcards = Convert.ToBoolean(MatchWildcards);
             if (ReplaceWith != null) Replacement.Text = ReplaceWith.ToString();
+            if (string.IsNullOrEmpty(Text)) return false;
             string pattern = this.MatchWildcards ? wildcardToRegex(Text) : Regex.Escape(wordCodes(Text));
-            string source = range.Text;
             Regex regex = new Regex(pattern);
+            List<Match> matches = regex.Matches(range.Text).Cast<Match>().Where(m => m.Length > 0).ToList();
             if (Replace == null || Convert.ToInt32(Replace) == (int)WdReplace.wdReplaceNone)
             {
-                Match m = regex.Match(source);
-                if (m.Success) { int s = range.start; range.start = s + m.Index; range.end = s + m.Index + m.Length; }
-                return m.Success;
+                if (matches.Count == 0) return false;
+                int s = range.start;
+                range.start = s + matches[0].Index;
+                range.end = range.start + matches[0].Length;
+                return true;
             }
+            if (Convert.ToInt32(Replace) == (int)WdReplace.wdReplaceOne) matches = matches.Take(1).ToList();
             string replacement = wordCodes(Replacement.Text ?? "");
-            string result = Convert.ToInt32(Replace) == (int)WdReplace.wdReplaceAll ? regex.Replace(source, m => expand(m, replacement)) : regex.Replace(source, m => expand(m, replacement), 1);
-            if (result == source) return false;
-            range.Text = result;
-            return true;
+            // From the last match back, so that the earlier offsets stay right.
+            int origin = range.start, end = range.end;
+            for (int i = matches.Count - 1; i >= 0; i--)
+            {
+                string with = expand(matches[i], replacement);
+                range.doc.replace(origin + matches[i].Index, origin + matches[i].Index + matches[i].Length, with);
+                end += with.Length - matches[i].Length;
+            }
+            range.start = origin;
+            range.end = end;
+            return matches.Count > 0;
         }
 
         private static string expand(Match m, string replacement)
@@ -428,7 +428,7 @@ namespace Microsoft.Office.Interop.Word
                 else if (c == '<') sb.Append(@"\b(?=\w)");
                 else if (c == '>') sb.Append(@"\b(?<=\w)");
                 else if (c == '{') { int j = pattern.IndexOf('}', i); sb.Append('{').Append(pattern.Substring(i + 1, j - i - 1).Replace(";", ",")).Append('}'); i = j; }
-                else if (c == '[') { int j = pattern.IndexOf(']', i); string set = pattern.Substring(i + 1, j - i - 1); sb.Append('[').Append(set.StartsWith("!") ? "^" + set.Substring(1) : set).Append(']'); i = j; }
+                else if (c == '[') { int j = pattern.IndexOf(']', i); string set = wordCodes(pattern.Substring(i + 1, j - i - 1)); sb.Append('[').Append(set.StartsWith("!") ? "^" + set.Substring(1) : set).Append(']'); i = j; }
                 else if (c == '(' || c == ')') sb.Append(c);
                 else sb.Append(Regex.Escape(c.ToString()));
             }

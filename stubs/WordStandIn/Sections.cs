@@ -8,37 +8,18 @@ namespace Microsoft.Office.Interop.Word
     using System.IO;
     using System.Linq;
 
-    public class StyleFont
-    {
-        public string Name = "Calibri";
-        public float Size = 11;
-        public int Bold, Italic, Underline;
-        public ColorFormat TextColor = new ColorFormat(0);
-    }
-
-    public class StyleFormat
-    {
-        public float LineSpacing = 12;
-        public int Alignment;
-    }
-
+    /// <summary>A paragraph style: its font and format are one set of paragraph properties.</summary>
     public class Style
     {
-        public Style(string name) { NameLocal = name; Font = new StyleFont(); ParagraphFormat = new StyleFormat(); OutlineLevel = 10; }
+        internal ParaProps props = new ParaProps();
+        public Style(string name) { NameLocal = name; OutlineLevel = 10; }
         public string NameLocal { get; set; }
-        public StyleFont Font { get; private set; }
-        public StyleFormat ParagraphFormat { get; private set; }
+        public Font Font { get { return new Font(props); } }
+        public ParagraphFormat ParagraphFormat { get { return new ParagraphFormat(props); } }
         /// <summary>1 to 9 for headings that a table of contents lists; 10 for body text.</summary>
         public int OutlineLevel { get; set; }
         public override string ToString() { return NameLocal; }
-        internal Style Clone()
-        {
-            Style s = new Style(NameLocal) { OutlineLevel = OutlineLevel };
-            s.Font.Name = Font.Name; s.Font.Size = Font.Size; s.Font.Bold = Font.Bold; s.Font.Italic = Font.Italic; s.Font.Underline = Font.Underline;
-            s.Font.TextColor = new ColorFormat(Font.TextColor.RGB);
-            s.ParagraphFormat.LineSpacing = ParagraphFormat.LineSpacing; s.ParagraphFormat.Alignment = ParagraphFormat.Alignment;
-            return s;
-        }
+        internal Style Clone() { return new Style(NameLocal) { OutlineLevel = OutlineLevel, props = props.Clone() }; }
     }
 
     public class Styles : IEnumerable
