@@ -106,7 +106,12 @@ public class Host
                 while ((line = input.ReadLine()) != null)
                 {
                     string command = line;
-                    window.Invoke((Action)(() => Execute(command)));
+                    // Waits only until the command starts: one that opens a dialog goes on while
+                    // the next commands answer it.
+                    ManualResetEvent started = new ManualResetEvent(false);
+                    window.BeginInvoke((Action)(() => { started.Set(); Execute(command); }));
+                    started.WaitOne();
+                    Thread.Sleep(200);
                     if (command.Trim() == "quit") return;
                 }
                 window.BeginInvoke((Action)(() => Execute("quit")));
@@ -184,7 +189,7 @@ public class Host
         }
         catch (Exception e)
         {
-            output.WriteLine("error: " + e.GetType().Name + ": " + e.Message);
+            output.WriteLine("error: " + e.GetType().Name + ": " + e.Message + " (" + (e.StackTrace ?? "").Split('\n')[0].Trim() + ")");
         }
         output.Flush();
     }

@@ -38,6 +38,8 @@ namespace Microsoft.Office.Interop.Word
         private readonly List<WeakReference> ranges = new List<WeakReference>();
         private string undoText;
         private List<ParaProps> undoParas;
+        private List<bool> undoBreaks;
+        private List<Section> undoSections;
         private Template template;
 
         internal Document(Application app)
@@ -146,6 +148,8 @@ namespace Microsoft.Office.Interop.Word
             {
                 text = new StringBuilder(undoText);
                 paras = undoParas;
+                breaks = undoBreaks;
+                sections = undoSections;
                 undoText = null;
             }
         }
@@ -234,10 +238,12 @@ namespace Microsoft.Office.Interop.Word
             start = Math.Max(0, Math.Min(start, text.Length));
             end = Math.Max(start, Math.Min(end, text.Length));
             // The final paragraph mark stays, as in Word.
-            if (end == text.Length && end > start && inserted.Length == 0) end--;
+            if (end == text.Length && end > start) end--;
             if (end <= start && inserted.Length == 0) return;
             undoText = text.ToString();
             undoParas = paras.Select(p => p.Clone()).ToList();
+            undoBreaks = new List<bool>(breaks);
+            undoSections = new List<Section>(sections);
 
             int pi = paragraphIndexAt(start);
             int fi = 0;
@@ -256,10 +262,10 @@ namespace Microsoft.Office.Interop.Word
                     breaks.RemoveAt(fi);
                 }
             }
-            // Marks that the edit puts back take the properties of those it removed, in order.
-            List<ParaProps> removed = paras.GetRange(pi, removedMarks);
-            paras.RemoveRange(pi, removedMarks);
-            if (paras.Count == 0 || pi >= paras.Count) paras.Insert(Math.Min(pi, paras.Count), (paras.Count > 0 ? paras[paras.Count - 1] : new ParaProps()).Clone());
+            // Joined paragraphs keep the first one's properties, as in Word; marks that the edit
+            // puts back give the following paragraphs those of the paragraphs it joined, in order.
+            List<ParaProps> removed = paras.GetRange(pi + 1, removedMarks);
+            paras.RemoveRange(pi + 1, removedMarks);
             text.Remove(start, end - start);
 
             int insertIndex = pi;
@@ -268,7 +274,7 @@ namespace Microsoft.Office.Interop.Word
                 if (isMark(c))
                 {
                     int k = insertIndex - pi;
-                    paras.Insert(insertIndex, k < removed.Count ? removed[k] : paras[insertIndex].Clone());
+                    paras.Insert(insertIndex + 1, k < removed.Count ? removed[k] : paras[pi].Clone());
                     insertIndex++;
                 }
                 if (c == '\f')
