@@ -1,3 +1,5 @@
+Imports System.Configuration
+
 ''' <summary>
 ''' Constants shared across the add-in: registry paths, messages, tips, building block and undo
 ''' record names, sizes, URLs (read from the add-in's settings), and file and folder names.
@@ -138,14 +140,15 @@ Public Module Common
     Public Const SUPER_TIP_SUBCHAPTERTITLE As String = "The title of a section inside a chapter."
     Public Const SUPER_TIP_SEPARATOR As String = "A break between scenes, in the symbols of the theme."
 
-    ' Servers (the add-in's settings point them elsewhere) and their request parts
-    Public ReadOnly FORESTER_URL As String = My.Settings.MetricsUrl
+    ' Servers (the appSettings of KindleCreateAddIn.dll.config point them elsewhere) and their
+    ' request parts
+    Public ReadOnly FORESTER_URL As String = If(ConfigurationManager.AppSettings("MetricsUrl"), "https://metrics.example/1/action")
     Public Const METRIC_SUFFIX_URL As String = "?marketplaceId=MARKETPLACE_ID&requestId=kca-request-id&session=kca_"
-    Public ReadOnly DET_HOST As String = My.Settings.UploadsHost
+    Public ReadOnly DET_HOST As String = If(ConfigurationManager.AppSettings("UploadsHost"), "https://uploads.example")
     Public Const DET_DSN_NAME As String = "kca"
     Public Const DET_DEVICE_TYPE As String = "DEVICE_TYPE_ID"
-    Public ReadOnly UPDATES_JSON_URL As String = My.Settings.UpdatesJsonUrl
-    Public ReadOnly ONLINE_CHECK_URL As String = My.Settings.OnlineCheckUrl
+    Public ReadOnly UPDATES_JSON_URL As String = If(ConfigurationManager.AppSettings("UpdatesJsonUrl"), "https://updates.example/kca/update.json")
+    Public ReadOnly ONLINE_CHECK_URL As String = If(ConfigurationManager.AppSettings("OnlineCheckUrl"), "http://www.google.com")
     Public Const UPDATES_JSON_CONTENT_TYPE As String = "application/json"
     Public Const UPDATES_JSON_METHOD As String = "GET"
     Public Const NOTICES_LINK As String = "https://help.example/notices"

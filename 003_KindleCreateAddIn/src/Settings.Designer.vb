@@ -25,38 +25,6 @@ Partial Friend NotInheritable Class MySettings
 #End If
 #End Region
 
-    <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
-     Global.System.Configuration.DefaultSettingValueAttribute("https://metrics.example/1/action")> _
-    Public ReadOnly Property MetricsUrl() As String
-        Get
-            Return CType(Me("MetricsUrl"), String)
-        End Get
-    End Property
-
-    <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
-     Global.System.Configuration.DefaultSettingValueAttribute("https://uploads.example")> _
-    Public ReadOnly Property UploadsHost() As String
-        Get
-            Return CType(Me("UploadsHost"), String)
-        End Get
-    End Property
-
-    <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
-     Global.System.Configuration.DefaultSettingValueAttribute("https://updates.example/kca/update.json")> _
-    Public ReadOnly Property UpdatesJsonUrl() As String
-        Get
-            Return CType(Me("UpdatesJsonUrl"), String)
-        End Get
-    End Property
-
-    <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
-     Global.System.Configuration.DefaultSettingValueAttribute("http://www.google.com")> _
-    Public ReadOnly Property OnlineCheckUrl() As String
-        Get
-            Return CType(Me("OnlineCheckUrl"), String)
-        End Get
-    End Property
-
     Public Shared ReadOnly Property [Default]() As MySettings
         Get
 

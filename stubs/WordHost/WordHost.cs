@@ -183,7 +183,7 @@ public class Host
                 case "show": show(); break;
                 case "forms": foreach (Form f in Application.OpenForms) output.WriteLine("form " + f.GetType().Name + ": " + f.Text); break;
                 case "press": press(arg); break;
-                case "quit": AddIn.RunShutdown(); App.Quit(); output.WriteLine("bye"); output.Flush(); Application.Exit(); break;
+                case "quit": AddIn.RunShutdown(); App.Quit(); output.WriteLine("bye"); output.Flush(); Environment.Exit(0); break;
                 default: output.WriteLine("unknown command " + words[0]); break;
             }
         }
