@@ -105,6 +105,8 @@ Public Class FileUploadManager
                 ' aborts the request.
                 ThreadPool.RegisterWaitForSingleObject(result.AsyncWaitHandle, New WaitOrTimerCallback(AddressOf TimeoutCallback), request, m_requestTimeOut, True)
 
+                ' The callback stores the response; wait for it (or the timeout) before reading it.
+                SpinWait.SpinUntil(Function() state.response IsNot Nothing, CInt(m_requestTimeOut))
                 response = state.response
                 If response.StatusCode <> HttpStatusCode.OK Then
                     MetricManager.logMetric(New Metric("File-upload-failure"))
@@ -113,6 +115,8 @@ Public Class FileUploadManager
                     File.Delete(fileName)
                 End If
                 LOG.logInfo("Upload Status: " & response.StatusCode)
+                ' Closing frees the connection for the next upload.
+                response.Close()
             Next
         Catch e As Exception
             LOG.logInfo("Exception in file upload: " + e.Message, e)

@@ -75,7 +75,7 @@ public class Host
     public object RibbonObject;
     public XDocument RibbonXml;
     private readonly string addInPath;
-    private TextWriter output = Console.Out;
+    public TextWriter output = Console.Out;
 
     public Host(string addInPath) { this.addInPath = addInPath; }
 

@@ -87,16 +87,29 @@ namespace Microsoft.Office.Interop.Word
             }
         }
 
-        /// <summary>Copies the attached template's styles into the document.</summary>
+        /// <summary>
+        /// Copies the attached template's styles into the document. A paragraph takes the new
+        /// style's value where it had its old style's; direct formatting stays.
+        /// </summary>
         public void UpdateStyles()
         {
             foreach (Style style in template.StyleList)
             {
+                Style old = Styles.find(style.NameLocal);
                 Styles.put(style.Clone());
-            }
-            foreach (ParaProps p in paras)
-            {
-                applyStyle(p, p.Style);
+                if (old == null) continue;
+                ParaProps was = old.props, now = style.props;
+                foreach (ParaProps p in paras.Where(p => p.Style == style.NameLocal))
+                {
+                    if (p.FontName == was.FontName) p.FontName = now.FontName;
+                    if (p.Size == was.Size) p.Size = now.Size;
+                    if (p.Bold == was.Bold) p.Bold = now.Bold;
+                    if (p.Italic == was.Italic) p.Italic = now.Italic;
+                    if (p.Underline == was.Underline) p.Underline = now.Underline;
+                    if (p.Color == was.Color) p.Color = now.Color;
+                    if (p.LineSpacing == was.LineSpacing) p.LineSpacing = now.LineSpacing;
+                    if (p.Alignment == was.Alignment) p.Alignment = now.Alignment;
+                }
             }
         }
 
@@ -237,8 +250,9 @@ namespace Microsoft.Office.Interop.Word
         {
             start = Math.Max(0, Math.Min(start, text.Length));
             end = Math.Max(start, Math.Min(end, text.Length));
-            // The final paragraph mark stays, as in Word.
+            // The final paragraph mark stays, as in Word: nothing goes after it.
             if (end == text.Length && end > start) end--;
+            if (start == text.Length) start = end = text.Length - 1;
             if (end <= start && inserted.Length == 0) return;
             undoText = text.ToString();
             undoParas = paras.Select(p => p.Clone()).ToList();

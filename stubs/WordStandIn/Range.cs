@@ -303,7 +303,7 @@ namespace Microsoft.Office.Interop.Word
         }
 
         // Word's list of font sizes that Grow and Shrink step through.
-        private static readonly float[] SIZES = { 8, 9, 10, 10.5f, 11, 12, 14, 16, 18, 20, 22, 24, 26, 28, 36, 48, 72 };
+        private static readonly float[] SIZES = { 8, 9, 10, 11, 12, 14, 16, 18, 20, 22, 24, 26, 28, 36, 48, 72 };
 
         public void Grow() { set(p => p.Size = SIZES.FirstOrDefault(s => s > p.Size) > 0 ? SIZES.First(s => s > p.Size) : p.Size + 10); }
         public void Shrink() { set(p => p.Size = SIZES.LastOrDefault(s => s < p.Size) > 0 ? SIZES.Last(s => s < p.Size) : Math.Max(1, p.Size - 1)); }
