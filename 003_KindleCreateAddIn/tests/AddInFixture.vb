@@ -41,6 +41,7 @@ Public Class AddInFixture
 
         server = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(bin, "StandInServer.exe") & """ 18766 """ & Store & """ """ & Updates & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         server.StandardOutput.ReadLine()
+        Threading.Tasks.Task.Run(Function() server.StandardOutput.ReadToEnd())
 
         Host = New Host(Path.Combine(bin, "KindleCreateAddIn.dll"))
         Host.output = New StringWriter()

@@ -28,6 +28,7 @@ namespace KindleDesktopService.Tests
             string exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StandInServer.exe");
             server = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\" 18765 \"" + Store + "\" \"" + Store + "-updates\"") { UseShellExecute = false, RedirectStandardOutput = true });
             server.StandardOutput.ReadLine();
+            System.Threading.Tasks.Task.Run(() => server.StandardOutput.ReadToEnd());
         }
 
         public void Dispose()

@@ -9,6 +9,7 @@ using System;
 using System.IO;
 using System.Net;
 using System.Text;
+using System.Threading;
 
 static class StandInServer
 {
@@ -24,16 +25,20 @@ static class StandInServer
         while (true)
         {
             HttpListenerContext context = listener.GetContext();
-            try
+            // Each request on its own thread, so that a slow client holds up no other.
+            ThreadPool.QueueUserWorkItem(delegate
             {
-                Handle(context, store, updates);
-            }
-            catch (Exception e)
-            {
-                Console.WriteLine(e.Message);
-                context.Response.StatusCode = 500;
-            }
-            context.Response.Close();
+                try
+                {
+                    Handle(context, store, updates);
+                }
+                catch (Exception e)
+                {
+                    Console.WriteLine(e.Message);
+                    context.Response.StatusCode = 500;
+                }
+                context.Response.Close();
+            });
         }
     }
 
@@ -42,6 +47,7 @@ static class StandInServer
         HttpListenerRequest request = context.Request;
         string path = Uri.UnescapeDataString(request.Url.AbsolutePath);
         Console.WriteLine(request.HttpMethod + " " + request.Url.PathAndQuery);
+        Console.Out.Flush();
         if (request.HttpMethod == "POST")
         {
             string key = Path.GetFileName(request.QueryString["key"] ?? "upload");
@@ -57,7 +63,10 @@ static class StandInServer
         }
         else if (path.StartsWith("/metrics/"))
         {
-            File.AppendAllText(Path.Combine(store, "metrics.log"), request.Url.PathAndQuery + Environment.NewLine);
+            lock (store)
+            {
+                File.AppendAllText(Path.Combine(store, "metrics.log"), request.Url.PathAndQuery + Environment.NewLine);
+            }
             Reply(context, 200, Encoding.UTF8.GetBytes("{}"));
         }
         else if (path == "/")
