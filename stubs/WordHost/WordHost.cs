@@ -79,17 +79,19 @@ public class Host
 
     public Host(string addInPath) { this.addInPath = addInPath; }
 
-    /// <summary>Loads and starts the add-in as VSTO does, then loads its ribbon.</summary>
+    /// <summary>Loads and starts the add-in as VSTO does.</summary>
     public void Start()
     {
         Assembly assembly = Assembly.LoadFrom(addInPath);
         Type type = assembly.GetTypes().First(t => typeof(Microsoft.Office.Tools.AddInBase).IsAssignableFrom(t));
         AddIn = (Microsoft.Office.Tools.AddInBase)Activator.CreateInstance(type, new Factory(), new HostServices(App));
         AddIn.RunInitialize();
+        // As VSTO does, the ribbon is made and loaded before Startup.
         RibbonObject = AddIn.RunCreateRibbonExtensibilityObject();
         RibbonXml = XDocument.Parse(((IRibbonExtensibility)RibbonObject).GetCustomUI("Microsoft.Word.Document"));
         string onLoad = (string)RibbonXml.Root.Attribute("onLoad");
         if (onLoad != null) Call(onLoad, Ribbon);
+        AddIn.RunFinishInitialization();
     }
 
     public int Run(TextReader input, TextWriter output)

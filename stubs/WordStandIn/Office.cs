@@ -96,8 +96,9 @@ namespace Microsoft.Office.Tools
     }
 
     /// <summary>
-    /// The VSTO add-in base: the host runs Initialize, InitializeDataBindings and
-    /// FinishInitialization (which raises Startup through OnStartup), and OnShutdown at the end.
+    /// The VSTO add-in base: the host runs Initialize and InitializeDataBindings, loads the
+    /// ribbon, then FinishInitialization (which raises Startup through OnStartup), and OnShutdown
+    /// at the end.
     /// </summary>
     public abstract class AddInBase : IDisposable
     {
@@ -132,7 +133,8 @@ namespace Microsoft.Office.Tools
         public void Dispose() { }
 
         // The host runner calls these, as VSTO does.
-        public void RunInitialize() { Initialize(); InitializeDataBindings(); FinishInitialization(); }
+        public void RunInitialize() { Initialize(); InitializeDataBindings(); }
+        public void RunFinishInitialization() { FinishInitialization(); }
         public Microsoft.Office.Core.IRibbonExtensibility RunCreateRibbonExtensibilityObject() { return CreateRibbonExtensibilityObject(); }
         public void RunShutdown() { OnShutdown(); }
     }
