@@ -90,6 +90,8 @@ error_handler:
         Return result
     End Function
 
+    ' The upload thread logs metrics too; one insert at a time shares the connection and command.
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.Synchronized)>
     Public Shared Sub logMetric(name As String, value As String, bookId As String)
         connectDb()
         command.CommandText = DBConstants.INSERT_QUERY
