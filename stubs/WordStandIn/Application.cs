@@ -33,8 +33,6 @@ namespace Microsoft.Office.Interop.Word
         public UndoRecord UndoRecord { get; private set; }
         public bool ScreenUpdating { get; set; }
         internal bool Modified { get; set; }
-        public string Name { get { return "Microsoft Word"; } }
-        public string Version { get { return "16.0"; } }
 
         /// <summary>Throws as Word does when no document is open.</summary>
         public Document ActiveDocument
@@ -50,7 +48,6 @@ namespace Microsoft.Office.Interop.Word
 
         public float InchesToPoints(float Inches) { return Inches * 72; }
         public float LinesToPoints(float Lines) { return Lines * 12; }
-        public float PointsToInches(float Points) { return Points / 72; }
 
         public void Quit(object SaveChanges = null) { Documents.closeAll(); }
 
@@ -85,7 +82,7 @@ namespace Microsoft.Office.Interop.Word
         private readonly List<Document> list = new List<Document>();
         internal Documents(Application app) { this.app = app; }
         public int Count { get { return list.Count; } }
-        public Document this[object Index] { get { return Index is int ? list[(int)Index - 1] : list.First(d => d.FullName == Index.ToString() || d.Name == Index.ToString()); } }
+        public Document this[int Index] { get { return list[Index - 1]; } }
         public IEnumerator GetEnumerator() { return list.GetEnumerator(); }
 
         public Document Add(object Template = null)
@@ -152,7 +149,6 @@ namespace Microsoft.Office.Interop.Word
         internal Template(string fullName) { FullName = fullName; BuildingBlockEntries = new BuildingBlockEntries(); }
         public string FullName { get; private set; }
         public string Name { get { return Path.GetFileName(FullName); } }
-        public string Path_ { get { return Path.GetDirectoryName(FullName); } }
         public BuildingBlockEntries BuildingBlockEntries { get; private set; }
         public override string ToString() { return Name; }
 

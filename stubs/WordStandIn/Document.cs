@@ -64,8 +64,6 @@ namespace Microsoft.Office.Interop.Word
         public TablesOfContents TablesOfContents { get; private set; }
         public bool Saved { get; set; }
         public string FullName { get; set; }
-        public string Name { get { return Path.GetFileName(FullName); } }
-        public string Text { get { return text.ToString(); } }
 
         public Paragraphs Paragraphs { get { return Content.Paragraphs; } }
         public Sections Sections { get { return new Sections(this, 0, text.Length); } }

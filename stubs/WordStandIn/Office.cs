@@ -8,7 +8,7 @@ namespace Microsoft.Office.Core
 
     public interface IRibbonExtensibility { string GetCustomUI(string RibbonID); }
     public interface IRibbonUI { void Invalidate(); void InvalidateControl(string ControlID); }
-    public interface IRibbonControl { string Id { get; } object Context { get; } string Tag { get; } }
+    public interface IRibbonControl { string Id { get; } }
 
     public enum MsoDocProperties { msoPropertyTypeNumber = 1, msoPropertyTypeBoolean = 2, msoPropertyTypeDate = 3, msoPropertyTypeString = 4 }
 
@@ -25,7 +25,6 @@ namespace Microsoft.Office.Core
     {
         internal readonly Dictionary<string, object> values = new Dictionary<string, object>();
         internal void set(string name, object value) { values[name] = value; }
-        public int Count { get { return values.Count; } }
 
         public DocumentProperty this[object Index]
         {
@@ -63,8 +62,6 @@ namespace Microsoft.Office.Tools
 {
     using System;
     using System.ComponentModel;
-
-    public interface ICachedDataProvider { }
 
     public class CachedDataHost
     {

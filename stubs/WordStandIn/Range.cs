@@ -24,7 +24,6 @@ namespace Microsoft.Office.Interop.Word
         public int Start { get { return start; } set { start = value; } }
         public int End { get { return end; } set { end = value; } }
         public Document Document { get { return doc; } }
-        public Range Duplicate { get { return new Range(doc, start, end); } }
 
         public virtual string Text
         {
@@ -101,8 +100,6 @@ namespace Microsoft.Office.Interop.Word
             end = oldEnd + Text.Length;
         }
 
-        public void InsertParagraphAfter() { InsertAfter("\r"); }
-
         public void InsertBreak(object Type = null)
         {
             WdBreakType kind = Type == null ? WdBreakType.wdPageBreak : (WdBreakType)Convert.ToInt32(Type);
@@ -138,14 +135,6 @@ namespace Microsoft.Office.Interop.Word
         {
             return new Range(doc, 0, 0);
         }
-
-        /// <summary>Grows the range to whole paragraphs.</summary>
-        public void Expand(object Unit = null)
-        {
-            int pi = doc.paragraphIndexAt(start), pe = doc.paragraphIndexAt(Math.Max(start, end - 1));
-            start = doc.paragraphStart(pi);
-            end = doc.paragraphEnd(pe);
-        }
     }
 
     public class Selection : Range
@@ -168,7 +157,7 @@ namespace Microsoft.Office.Interop.Word
             start = end = start + 1;
         }
 
-        public void TypeText(string Text)
+        private void TypeText(string Text)
         {
             doc.replace(start, end, Text);
             start = end = start + Text.Length;
@@ -213,11 +202,6 @@ namespace Microsoft.Office.Interop.Word
         public ParagraphFormat Format { get { return range.ParagraphFormat; } }
         public DropCap DropCap { get { return new DropCap(props); } }
         public int OutlineLevel { get { Style s = doc.Styles.find(props.Style); return s == null ? 10 : s.OutlineLevel; } }
-        public Paragraph Next(object Count = null)
-        {
-            int i = doc.paragraphIndexAt(range.start) + 1;
-            return i < doc.paras.Count ? new Paragraph(doc, i) : null;
-        }
     }
 
     public class Paragraphs : IEnumerable
@@ -234,8 +218,6 @@ namespace Microsoft.Office.Interop.Word
 
         public int Count { get { return last - first + 1; } }
         public Paragraph this[int Index] { get { if (Index < 1 || Index > Count) throw new System.Runtime.InteropServices.COMException("The requested member of the collection does not exist."); return new Paragraph(doc, first + Index - 1); } }
-        public Paragraph First { get { return this[1]; } }
-        public Paragraph Last { get { return this[Count]; } }
         public ParagraphFormat Format { get { return new ParagraphFormat(doc, doc.paragraphStart(first), doc.paragraphEnd(last)); } }
 
         public IEnumerator GetEnumerator()
@@ -259,7 +241,6 @@ namespace Microsoft.Office.Interop.Word
         public int Count { get { return end - start; } }
         public Range this[int Index] { get { return new Range(doc, start + Index - 1, start + Index); } }
         public Range First { get { return Count > 0 ? this[1] : null; } }
-        public Range Last { get { return Count > 0 ? this[Count] : null; } }
 
         public IEnumerator GetEnumerator()
         {
@@ -344,7 +325,6 @@ namespace Microsoft.Office.Interop.Word
         public string FontName { get { return props.DropFont; } set { props.DropFont = value; } }
         public float DistanceFromText { get { return props.DropDistance; } set { props.DropDistance = value; } }
         public void Enable() { if (props.DropPosition == WdDropPosition.wdDropNone) props.DropPosition = WdDropPosition.wdDropNormal; }
-        public void Clear() { props.DropPosition = WdDropPosition.wdDropNone; }
     }
 
     /// <summary>Find and replace over the range's text; wildcard patterns become regular expressions.</summary>
@@ -359,7 +339,6 @@ namespace Microsoft.Office.Interop.Word
         public bool Forward { get; set; }
         public WdFindWrap Wrap { get; set; }
         public bool Format { get; set; }
-        public bool MatchCase { get; set; }
 
         public void ClearFormatting() { }
 

@@ -80,8 +80,6 @@ namespace Microsoft.Office.Interop.Word
         }
         public int Count { get { return list.Count; } }
         public Section this[int Index] { get { return list[Index - 1]; } }
-        public Section First { get { return list[0]; } }
-        public Section Last { get { return list[list.Count - 1]; } }
         public IEnumerator GetEnumerator() { return list.GetEnumerator(); }
     }
 
@@ -138,7 +136,6 @@ namespace Microsoft.Office.Interop.Word
         public Range Range { get { return text.Content; } }
         public bool LinkToPrevious { get; set; }
         public PageNumbers PageNumbers { get; private set; }
-        public bool Exists { get { return true; } }
     }
 
     public class PageNumbers
@@ -147,7 +144,6 @@ namespace Microsoft.Office.Interop.Word
         public int StartingNumber { get; set; }
         public WdPageNumberStyle NumberStyle { get; set; }
         public int Count { get; private set; }
-        public bool ShowFirstPageNumber { get; set; }
         public void Add(object PageNumberAlignment = null, object FirstPage = null) { Count++; }
     }
 
@@ -170,17 +166,14 @@ namespace Microsoft.Office.Interop.Word
         private readonly List<TableOfContents> list = new List<TableOfContents>();
         private readonly Document doc;
         internal TablesOfContents(Document doc) { this.doc = doc; }
-        public int Count { get { return list.Count; } }
         public TableOfContents Add(Range Range) { TableOfContents toc = new TableOfContents(doc, doc.paragraphIndexAt(Range.Start)); list.Add(toc); toc.Update(); return toc; }
-        public TableOfContents this[int Index] { get { return list[Index - 1]; } }
         public IEnumerator GetEnumerator() { return list.GetEnumerator(); }
     }
 
+    /// <summary>Custom undo records group nothing here: Undo undoes the last change only.</summary>
     public class UndoRecord
     {
-        public bool IsRecordingCustomRecord { get; private set; }
-        public string CustomRecordName { get; private set; }
-        public void StartCustomRecord(string Name = "") { IsRecordingCustomRecord = true; CustomRecordName = Name; }
-        public void EndCustomRecord() { IsRecordingCustomRecord = false; }
+        public void StartCustomRecord(string Name = "") { }
+        public void EndCustomRecord() { }
     }
 }
