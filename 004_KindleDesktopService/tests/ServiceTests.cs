@@ -199,5 +199,24 @@ namespace KindleDesktopService.Tests
             Assert.Equal("own|1.0", configured.getAppId() + "|" + configured.getAppVersion());
             Assert.Equal("|", bare.getAppId() + "|" + bare.getAppVersion());
         }
+
+        [Fact]
+        public void InstallutilRunsTheInstallerForTheServiceItStarts()
+        {
+            ProcessStartInfo info = new ProcessStartInfo("mono", "/usr/lib/mono/4.5/installutil.exe KindleDesktopService.exe")
+            {
+                UseShellExecute = false,
+                RedirectStandardOutput = true,
+                WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
+            };
+            using (Process installutil = Process.Start(info))
+            {
+                Assert.Contains("OnCommitted", installutil.StandardOutput.ReadToEnd());
+                installutil.WaitForExit();
+                Assert.Equal(0, installutil.ExitCode);
+            }
+            System.ServiceProcess.ServiceInstaller service = new KindleServiceInstaller().Installers.OfType<System.ServiceProcess.ServiceInstaller>().Single();
+            Assert.Equal(new TestableService().ServiceName, service.ServiceName);
+        }
     }
 }
