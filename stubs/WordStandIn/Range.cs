@@ -43,7 +43,7 @@ namespace Microsoft.Office.Interop.Word
         public int Underline { get { return Font.Underline; } set { Font.Underline = value; } }
         public WdColorIndex HighlightColorIndex
         {
-            get { return doc.parasIn(start, end).Select(p => p.Highlight).Distinct().Count() == 1 ? doc.parasIn(start, end).First().Highlight : (WdColorIndex)9999999; }
+            get { List<WdColorIndex> v = doc.parasIn(start, end).Select(p => p.Highlight).Distinct().ToList(); return v.Count == 1 ? v[0] : (WdColorIndex)Font.Undefined; }
             set { foreach (ParaProps p in doc.parasIn(start, end)) p.Highlight = value; }
         }
 
