@@ -129,7 +129,14 @@ Public Class FileUploadManager
     Private Shared Sub ResponseCallBack(ByVal result As IAsyncResult)
         Dim state As RequestState = result.AsyncState
         Dim request = state.request
-        Dim resp As HttpWebResponse = request.EndGetResponse(result)
+        Dim resp As HttpWebResponse
+        Try
+            resp = request.EndGetResponse(result)
+        Catch e As WebException
+            ' An answer other than 2xx comes as a WebException that carries the response, so the
+            ' upload loop checks its status. Without a response, the wait runs out and the loop's Catch logs it.
+            resp = e.Response
+        End Try
         state.response = resp
     End Sub
 

@@ -3,8 +3,9 @@ Imports System.Reflection
 Imports Microsoft.Win32
 
 ''' <summary>
-''' Starts the stand-in server on 127.0.0.1:18766 (App.config points the add-in at it) and the
-''' add-in inside the Word host once, in a program folder of its own, on its first launch.
+''' Starts the stand-in server on 127.0.0.1:18766, the uploads host on 127.0.0.1:18768 (App.config
+''' points the add-in at both) and the add-in inside the Word host once, in a program folder of its
+''' own, on its first launch.
 ''' </summary>
 Public Class AddInFixture
     Implements IDisposable
@@ -14,6 +15,7 @@ Public Class AddInFixture
     Public ReadOnly Store As String = Path.Combine(Root, "store")
     Public ReadOnly Updates As String = Path.Combine(Root, "updates")
     Public ReadOnly Host As Host
+    Public ReadOnly Uploads As UploadsHost
     Public TourShown As Integer
     Public ReadOnly ToursAtStart As Integer
     Private ReadOnly server As Process
@@ -42,6 +44,7 @@ Public Class AddInFixture
         server = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(bin, "StandInServer.exe") & """ 18766 """ & Store & """ """ & Updates & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         server.StandardOutput.ReadLine()
         Threading.Tasks.Task.Run(Function() server.StandardOutput.ReadToEnd())
+        Uploads = New UploadsHost(Store)
 
         Host = New Host(Path.Combine(bin, "KindleCreateAddIn.dll"))
         Host.output = New StringWriter()
@@ -66,10 +69,13 @@ Public Class AddInFixture
 
     ''' <summary>The stored metrics, as the flush would send them.</summary>
     Public Function Metrics() As String
-        SqliteDBUtility.connectDb()
-        Dim text As String = SqliteDBUtility.getMetricsString()
-        SqliteDBUtility.CloseDB()
-        Return text
+        ' Synchronized logMetric locks the type, so an upload thread's metric waits for this read.
+        SyncLock GetType(SqliteDBUtility)
+            SqliteDBUtility.connectDb()
+            Dim text As String = SqliteDBUtility.getMetricsString()
+            SqliteDBUtility.CloseDB()
+            Return text
+        End SyncLock
     End Function
 
     Public Sub SelectParagraphs(first As Integer, Optional last As Integer = 0)
@@ -85,6 +91,32 @@ Public Class AddInFixture
     Public Function WaitFor(condition As Func(Of Boolean)) As Boolean
         Return Threading.SpinWait.SpinUntil(condition, 15000)
     End Function
+End Class
+
+''' <summary>
+''' Answers each POST with Status, a while after the request (as a remote host does), and on 200
+''' stores the body under its key, as the stand-in server does.
+''' </summary>
+Public Class UploadsHost
+    Public Status As Integer = 200
+    Private ReadOnly listener As New Net.HttpListener
+
+    Public Sub New(store As String)
+        listener.Prefixes.Add("http://127.0.0.1:18768/")
+        listener.Start()
+        Threading.Tasks.Task.Run(Sub()
+                                     Do
+                                         Dim context As Net.HttpListenerContext = listener.GetContext()
+                                         Dim body As New MemoryStream
+                                         context.Request.InputStream.CopyTo(body)
+                                         Threading.Thread.Sleep(100)
+                                         Dim answer As Integer = Status
+                                         If answer = 200 Then File.WriteAllBytes(Path.Combine(store, context.Request.QueryString("key")), body.ToArray())
+                                         context.Response.StatusCode = answer
+                                         context.Response.Close()
+                                     Loop
+                                 End Sub)
+    End Sub
 End Class
 
 <CollectionDefinition("AddIn")>

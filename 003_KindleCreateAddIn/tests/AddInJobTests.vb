@@ -222,6 +222,24 @@ Public Class AddInJobTests
     End Sub
 
     <Fact>
+    Public Sub UploadAnsweredWithErrorStaysQueuedUntilAccepted()
+        Dim queued As String = Path.Combine(AddInFixture.Root, "crash.txt")
+        File.WriteAllText(queued, "crash")
+        FileUploadManager.AddToUploadsQueue(queued)
+        fx.Uploads.Status = 500
+        Try
+            FileUploadManager.triggerUpload()
+            Assert.True(fx.WaitFor(Function() fx.Metrics().Contains("/metric-:File-upload-failure")))
+            Assert.True(File.Exists(Path.Combine(program, Common.UPLOADS_FOLDER, "crash.txt")))
+        Finally
+            fx.Uploads.Status = 200
+        End Try
+        FileUploadManager.triggerUpload()
+        Assert.True(fx.WaitFor(Function() File.Exists(Path.Combine(fx.Store, "crash.txt"))))
+        Assert.True(fx.WaitFor(Function() Not File.Exists(Path.Combine(program, Common.UPLOADS_FOLDER, "crash.txt"))))
+    End Sub
+
+    <Fact>
     Public Sub DownloadsNewerInstallerAndPromptsOnQuit()
         Directory.CreateDirectory(fx.Updates)
         File.WriteAllText(Path.Combine(fx.Updates, "setup.exe"), "installer")

@@ -9,16 +9,51 @@ namespace KindleDesktopService.Tests
     using System.Diagnostics;
     using System.IO;
     using System.Linq;
+    using System.Net;
     using System.Text;
     using System.Threading;
     using Xunit;
 
     /// <summary>
-    /// Starts the stand-in server on 127.0.0.1:18765 (the port that App.config names) once for all tests.
+    /// The uploads host that App.config names, on 127.0.0.1:18767: answers each POST with Status and,
+    /// on 200, stores the body under its key, as the stand-in server does.
+    /// </summary>
+    public class UploadsHost
+    {
+        public volatile int Status = 200;
+        private readonly HttpListener listener = new HttpListener();
+
+        public UploadsHost(string store)
+        {
+            listener.Prefixes.Add("http://127.0.0.1:18767/");
+            listener.Start();
+            System.Threading.Tasks.Task.Run(() =>
+            {
+                while (true)
+                {
+                    HttpListenerContext context = listener.GetContext();
+                    MemoryStream body = new MemoryStream();
+                    context.Request.InputStream.CopyTo(body);
+                    // A remote host answers after BeginGetResponse returns, so the response callback
+                    // runs on a pool thread, as it does for the service.
+                    Thread.Sleep(100);
+                    int status = Status;
+                    if (status == 200) File.WriteAllBytes(Path.Combine(store, context.Request.QueryString["key"]), body.ToArray());
+                    context.Response.StatusCode = status;
+                    context.Response.Close();
+                }
+            });
+        }
+    }
+
+    /// <summary>
+    /// Starts the stand-in server on 127.0.0.1:18765 (metrics and the online check) and the uploads
+    /// host once for all tests.
     /// </summary>
     public class ServerFixture : IDisposable
     {
         public readonly string Store = Path.Combine(Path.GetTempPath(), "kds-tests-store");
+        public readonly UploadsHost Uploads;
         private readonly Process server;
 
         public ServerFixture()
@@ -29,6 +64,7 @@ namespace KindleDesktopService.Tests
             server = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\" 18765 \"" + Store + "\" \"" + Store + "-updates\"") { UseShellExecute = false, RedirectStandardOutput = true });
             server.StandardOutput.ReadLine();
             System.Threading.Tasks.Task.Run(() => server.StandardOutput.ReadToEnd());
+            Uploads = new UploadsHost(Store);
         }
 
         public void Dispose()
@@ -130,6 +166,27 @@ namespace KindleDesktopService.Tests
             Assert.Equal("log text", File.ReadAllText(uploaded));
             waitFor(() => Directory.GetFiles(Path.Combine(Constants.SERVICE_UPLOADS_FOLDER, "KCA")).Length == 0);
             Assert.False(File.Exists(Path.Combine(folder, "app.log")));
+        }
+
+        [Fact]
+        public void UploadAnsweredWithErrorStaysQueuedAndIsSentOnALaterTick()
+        {
+            string folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "kds-app")).FullName;
+            File.WriteAllText(Path.Combine(folder, "crash.log"), "crash text");
+            writeConfig("{\"AppName\":\"KCA\",\"AppId\":\"id8\",\"AppVersion\":\"1.0\",\"UploadFilesData\":[{\"FilePath\":\"" + folder + "/crash.log\",\"Interval\":500}]}");
+            fixture.Uploads.Status = 500;
+            try
+            {
+                AppConfigurator.Initialize();
+                waitFor(() => storedMetrics().Count(m => m == "File-upload-failed=") >= 2);
+                Assert.Single(Directory.GetFiles(Path.Combine(Constants.SERVICE_UPLOADS_FOLDER, "KCA"), "KCA_id8_1.0_*.log"));
+            }
+            finally
+            {
+                fixture.Uploads.Status = 200;
+            }
+            waitFor(() => Directory.GetFiles(fixture.Store, "KCA_id8_1.0_*.log").Any(f => File.ReadAllText(f) == "crash text"));
+            waitFor(() => Directory.GetFiles(Path.Combine(Constants.SERVICE_UPLOADS_FOLDER, "KCA")).Length == 0);
         }
 
         [Fact]

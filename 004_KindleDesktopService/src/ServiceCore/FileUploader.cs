@@ -95,6 +95,7 @@ namespace KindleDesktopService.ServiceCore
                 if (httpWebResponse.StatusCode != HttpStatusCode.OK)
                 {
                     // Log Error
+                    MetricsProcessor.logMetric(new Metric("File-upload-failed", "", ""));
                     LOG.logInfo("Sending upload request failed: " + httpWebResponse.StatusCode);
                 }
                 else
@@ -135,7 +136,17 @@ namespace KindleDesktopService.ServiceCore
             RequestState reqState = (RequestState)result.AsyncState;
             WebRequest webRequest = reqState.request;
 
-            HttpWebResponse response = (HttpWebResponse)webRequest.EndGetResponse(result);
+            HttpWebResponse response;
+            try
+            {
+                response = (HttpWebResponse)webRequest.EndGetResponse(result);
+            }
+            catch (WebException e)
+            {
+                // An answer other than 2xx comes as a WebException that carries the response, so
+                // uploadFile checks its status. Without a response, the wait runs out and its catch logs it.
+                response = (HttpWebResponse)e.Response;
+            }
             reqState.response = response;
         }
 
