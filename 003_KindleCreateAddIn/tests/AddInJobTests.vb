@@ -25,13 +25,23 @@ Public Class AddInJobTests
         fx.Host.Callback("ConvertForKindleBtn", "onAction")
     End Sub
 
+    Private Shared Sub Queue(name As String, text As String)
+        File.WriteAllText(Path.Combine(AddInFixture.Root, name), text)
+        FileUploadManager.AddToUploadsQueue(Path.Combine(AddInFixture.Root, name))
+    End Sub
+
+    ''' <summary>Waits until the server holds the file and the uploads folder no longer does.</summary>
+    Private Sub AssertPosted(name As String)
+        Assert.True(fx.WaitFor(Function() File.Exists(Path.Combine(fx.Store, name))))
+        Assert.True(fx.WaitFor(Function() Not File.Exists(Path.Combine(program, Common.UPLOADS_FOLDER, name))))
+    End Sub
+
     <Fact>
     Public Sub StartShowsTourOnceSendsQueuedUploadsAndLoadsRibbon()
         Assert.Equal(1, fx.ToursAtStart)
         Assert.Equal("False", Registry.GetValue(AddInFixture.ADDIN_KEY, "install", Nothing))
         Assert.True(File.Exists(Path.Combine(program, "appdata.json")))
-        Assert.True(fx.WaitFor(Function() File.Exists(Path.Combine(fx.Store, "queued.log"))))
-        Assert.True(fx.WaitFor(Function() Not File.Exists(Path.Combine(program, Common.UPLOADS_FOLDER, "queued.log"))))
+        AssertPosted("queued.log")
         Dim appId As String = Registry.GetValue(AddInFixture.ADDIN_KEY, "appId", Nothing)
         Assert.Equal(KindleAddInUtility.APP_ID, appId)
         Dim sent As String = Path.Combine(fx.Store, "metrics.log")
@@ -213,19 +223,14 @@ Public Class AddInJobTests
         MetricManager.flushMetrics()
         Assert.Contains("/metric-:Flush-check@v=42", File.ReadAllText(Path.Combine(fx.Store, "metrics.log")))
         Assert.Equal("", fx.Metrics())
-        Dim queued As String = Path.Combine(AddInFixture.Root, "report.txt")
-        File.WriteAllText(queued, "report")
-        FileUploadManager.AddToUploadsQueue(queued)
+        Queue("report.txt", "report")
         FileUploadManager.triggerUpload()
-        Assert.True(fx.WaitFor(Function() File.Exists(Path.Combine(fx.Store, "report.txt"))))
-        Assert.True(fx.WaitFor(Function() Not File.Exists(Path.Combine(program, Common.UPLOADS_FOLDER, "report.txt"))))
+        AssertPosted("report.txt")
     End Sub
 
     <Fact>
     Public Sub UploadAnsweredWithErrorStaysQueuedUntilAccepted()
-        Dim queued As String = Path.Combine(AddInFixture.Root, "crash.txt")
-        File.WriteAllText(queued, "crash")
-        FileUploadManager.AddToUploadsQueue(queued)
+        Queue("crash.txt", "crash")
         fx.Uploads.Status = 500
         Try
             FileUploadManager.triggerUpload()
@@ -235,8 +240,7 @@ Public Class AddInJobTests
             fx.Uploads.Status = 200
         End Try
         FileUploadManager.triggerUpload()
-        Assert.True(fx.WaitFor(Function() File.Exists(Path.Combine(fx.Store, "crash.txt"))))
-        Assert.True(fx.WaitFor(Function() Not File.Exists(Path.Combine(program, Common.UPLOADS_FOLDER, "crash.txt"))))
+        AssertPosted("crash.txt")
     End Sub
 
     <Fact>

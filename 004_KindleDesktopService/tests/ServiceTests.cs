@@ -129,6 +129,13 @@ namespace KindleDesktopService.Tests
             Assert.True(SpinWait.SpinUntil(condition, 15000));
         }
 
+        /// <summary>Waits until the server holds the text under a name of that pattern and KCA's upload folder is empty.</summary>
+        private void waitForUpload(string pattern, string text)
+        {
+            waitFor(() => Directory.GetFiles(fixture.Store, pattern).Any(f => File.ReadAllText(f) == text));
+            waitFor(() => Directory.GetFiles(Path.Combine(Constants.SERVICE_UPLOADS_FOLDER, "KCA")).Length == 0);
+        }
+
         [Fact]
         public void ServiceStartReadsConfigsAndStopRecordsAndStopsTimers()
         {
@@ -161,10 +168,7 @@ namespace KindleDesktopService.Tests
 
             AppConfigurator.Initialize();
 
-            string uploaded = null;
-            waitFor(() => (uploaded = Directory.GetFiles(fixture.Store, "KCA_id7_1.0_*.log").FirstOrDefault()) != null);
-            Assert.Equal("log text", File.ReadAllText(uploaded));
-            waitFor(() => Directory.GetFiles(Path.Combine(Constants.SERVICE_UPLOADS_FOLDER, "KCA")).Length == 0);
+            waitForUpload("KCA_id7_1.0_*.log", "log text");
             Assert.False(File.Exists(Path.Combine(folder, "app.log")));
         }
 
@@ -185,8 +189,7 @@ namespace KindleDesktopService.Tests
             {
                 fixture.Uploads.Status = 200;
             }
-            waitFor(() => Directory.GetFiles(fixture.Store, "KCA_id8_1.0_*.log").Any(f => File.ReadAllText(f) == "crash text"));
-            waitFor(() => Directory.GetFiles(Path.Combine(Constants.SERVICE_UPLOADS_FOLDER, "KCA")).Length == 0);
+            waitForUpload("KCA_id8_1.0_*.log", "crash text");
         }
 
         [Fact]
