@@ -33,6 +33,7 @@ Public Class CrashMonitor
 
         If IsNothing(myWordResiliencyKeys) Then
             'No value names exist in the Disabled Items Registry Key
+            DisabledAddins.Close()
             Return False
         Else
             'Loop through all the wordResiliencyKeys to find KC
@@ -51,9 +52,11 @@ Public Class CrashMonitor
                 If registryKey.ToLower.Contains("kindlecreateaddin") Then
                     'If the Disabled Item Reg Key is kindleCreateAddIn, then KC is disabled
                     'no need to loop through the other keys
+                    DisabledAddins.Close()
                     Return True
                 End If
             Next
+            DisabledAddins.Close()
             Return False
         End If
     End Function

@@ -65,13 +65,13 @@ Public Class FileUploadManager
     End Function
 
     Private Shared Sub uploadFiles()
+        Dim reader As System.IO.FileStream = Nothing
         Try
             ' The Try wraps the whole loop, so an exception on one file skips the files after it.
             For Each fileName In Directory.GetFiles(m_uploadsFolder)
                 LOG.logInfo("Uploading file: " + fileName)
 
                 Dim uri = New Uri(generateUrl(Path.GetFileName(fileName)))
-                Dim reader As System.IO.FileStream
                 Dim writer As Stream
                 Dim buffer() As Byte
                 Dim bytesInBuffer As Integer
@@ -96,6 +96,7 @@ Public Class FileUploadManager
                 ReDim buffer(CType(reader.Length, Integer))
                 bytesInBuffer = reader.Read(buffer, 0, CType(reader.Length, Integer))
                 writer.Write(buffer, 0, CType(reader.Length, Integer))
+                writer.Close()
                 reader.Close()
 
                 Dim state As New RequestState
@@ -106,7 +107,7 @@ Public Class FileUploadManager
                 ThreadPool.RegisterWaitForSingleObject(result.AsyncWaitHandle, New WaitOrTimerCallback(AddressOf TimeoutCallback), request, m_requestTimeOut, True)
 
                 ' The callback stores the response; wait for it (or the timeout) before reading it.
-                SpinWait.SpinUntil(Function() state.response IsNot Nothing, CInt(m_requestTimeOut))
+                SpinWait.SpinUntil(Function() Volatile.Read(state.response) IsNot Nothing, CInt(m_requestTimeOut))
                 response = state.response
                 If response.StatusCode <> HttpStatusCode.OK Then
                     MetricManager.logMetric(New Metric("File-upload-failure"))
@@ -119,6 +120,8 @@ Public Class FileUploadManager
                 response.Close()
             Next
         Catch e As Exception
+            ' A failure before the file was read leaves it open; closing it keeps it free to move or delete.
+            If reader IsNot Nothing Then reader.Close()
             LOG.logInfo("Exception in file upload: " + e.Message, e)
         End Try
     End Sub

@@ -220,7 +220,7 @@ Public Class GetStartedWindow
         Dim FinalizeLastControl = m_lastControlList(m_GetStartedConfig.FinalizePanelIndex)
 
         Dim v_gap As Double = getPercentValue(m_FormProperties.VerticalGap, m_parentContentPanel.Height)
-        Dim h_gap As Double = getPercentValue(m_FormProperties.HorizontalPadding, m_parentContentPanel.Height)
+        Dim h_gap As Double = getPercentValue(m_FormProperties.HorizontalPadding, m_parentContentPanel.Width)
         positionIntroductionPanel(introductionLastControl, v_gap, h_gap)
         positionThemesPanel(themesLastControl, v_gap, h_gap)
         positionTrimSizePanel(TrimOptionsLastControl, v_gap, h_gap)
@@ -316,9 +316,9 @@ Public Class GetStartedWindow
             End If
         Next
 
-        ' The text panel shrinks to fit the last label plus a gap on each side, capped at the page
-        ' height. IntroTextPanelContent must not be empty, or the index of -1 throws.
-        m_introductionTextPanel.Height = Math.Min(m_introductionPanel.Height, m_introPanelTextLabels(m_introPanelTextLabels.Count - 1).Top + getLabelHeight(m_introPanelTextLabels(m_introPanelTextLabels.Count - 1), m_introductionTextPanel) + (verticalGap * 2))
+        ' The text panel shrinks to fit the last label plus a gap on each side, capped at the space
+        ' left below the image, where it scrolls. IntroTextPanelContent must not be empty, or the index of -1 throws.
+        m_introductionTextPanel.Height = Math.Min(m_introductionTextPanel.Height, m_introPanelTextLabels(m_introPanelTextLabels.Count - 1).Top + getLabelHeight(m_introPanelTextLabels(m_introPanelTextLabels.Count - 1), m_introductionTextPanel) + (verticalGap * 2))
     End Sub
 
     Friend Sub positionThemesPanel(lastControl As Control, verticalGap As Double, horizontalGap As Double)

@@ -361,14 +361,15 @@ Public Class KindleAddInUtility
                     .Wrap = Word.WdFindWrap.wdFindContinue
                     .MatchWildcards = True
                     .Replacement.Text = replacementText
-                    .Execute(Replace:=Word.WdReplace.wdReplaceAll)
                     .Text = textToFind
+                    .Execute(Replace:=Word.WdReplace.wdReplaceAll)
                     .Execute(Replace:=Word.WdReplace.wdReplaceAll)
                 End With
                 .Characters.First.Delete()
             End With
             application.ScreenUpdating = True
         Catch e As Exception
+            application.ScreenUpdating = True
             handleException(e)
         End Try
     End Sub

@@ -408,6 +408,8 @@ PROC_ERR:
 PROC_ERR:
         If (Trim(Err.Description) <> "") Then
             MetricManager.logMetric("ERROR", Err.Description)
+            ' An error after StartCustomRecord skipped its end, so the record is closed here.
+            If Not IsNothing(undoActiveSection) Then undoActiveSection.EndCustomRecord()
         End If
     End Sub
 
@@ -484,10 +486,12 @@ PROC_ERR:
         If (IsNothing(kprPath)) Then
             MsgBox(Common.MSG_KPR_NOT_INSTALLED)
             MetricManager.logMetric("PreviewUnavailable", "")
+            undoActiveSection.EndCustomRecord()
             Exit Sub
         End If
         Dim currentFilePath As String = KindleAddInUtility.getCurrentFilePath()
         If (IsNothing(currentFilePath)) Then
+            undoActiveSection.EndCustomRecord()
             Exit Sub
         End If
 
@@ -652,12 +656,14 @@ PROC_ERR:
         undoActiveSection.StartCustomRecord(Common.PAGE_SIZE_CHANGE)
         Dim activeDoc As Microsoft.Office.Interop.Word.Document = KindleAddInUtility.GetActiveDocument()
         If (IsNothing(activeDoc)) Then
+            undoActiveSection.EndCustomRecord()
             Exit Sub
         End If
 
         oldPageSize = KindleAddInUtility.getPageSize(activeDoc)
         ' An unchanged size leaves the document as it is.
         If (oldPageSize = pageSize) Then
+            undoActiveSection.EndCustomRecord()
             Exit Sub
         End If
 
@@ -698,11 +704,11 @@ PROC_ERR:
         Try
             With pageSetUp
                 'Page sizes in word is set in points. Points = Inches * 72
-                'Left margin is Outer margin
-                .LeftMargin = wordApplication.InchesToPoints(CType(pageMargin.outerMargin, Single))
+                'With mirror margins Word takes the left margin as the inner margin
+                .LeftMargin = wordApplication.InchesToPoints(CType(pageMargin.innerMargin, Single))
 
-                'Right margin is inner margin
-                .RightMargin = wordApplication.InchesToPoints(CType(pageMargin.innerMargin, Single))
+                'and the right margin as the outer margin
+                .RightMargin = wordApplication.InchesToPoints(CType(pageMargin.outerMargin, Single))
 
                 'Top margin is top margin
                 .TopMargin = wordApplication.InchesToPoints(CType(pageMargin.topMargin, Single))

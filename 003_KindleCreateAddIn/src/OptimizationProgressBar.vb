@@ -31,8 +31,9 @@ Class OptimizationProgressBar
     End Sub
 
     Public Sub ShowForm()
-        ' Blocks until CloseForm closes the dialog.
+        ' Blocks until CloseForm closes the dialog. A closed modal form is only hidden, so it is disposed here.
         optimizationForm.ShowDialog()
+        optimizationForm.Dispose()
     End Sub
 
     Public Sub UpdateProgress(value As Integer)

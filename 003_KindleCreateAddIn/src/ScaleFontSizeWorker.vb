@@ -119,6 +119,11 @@ Partial Public Class ScaleFontSizeWorker
 
     Private Sub _BGW_Completed(sender As Object, e As RunWorkerCompletedEventArgs) _
         Handles backgroundWorker.RunWorkerCompleted
+        ' A failure in DoWork ends it before screen updating is switched back on.
+        If e.Error IsNot Nothing Then
+            MetricManager.logMetric("ERROR", e.Error.Message)
+            KindleAddInUtility.GetApplicationObject().ScreenUpdating = True
+        End If
         optimizationStatus.CloseForm()
     End Sub
 

@@ -46,8 +46,9 @@ Public Class SqliteDBUtility
         DBCon.Open()
         command.Connection = DBCon
 error_handler:
+        ' The failure goes to the log file: a metric would call connectDb again and fail the same way.
         If Err.Description <> "" Then
-            MetricManager.logMetric("Error", Err.Description)
+            LoggerInstance.getLogger().logError("Error", Err.Description)
         End If
     End Sub
 
@@ -94,6 +95,8 @@ error_handler:
     <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.Synchronized)>
     Public Shared Sub logMetric(name As String, value As String, bookId As String)
         connectDb()
+        ' connectDb has logged why the database did not open; the metric is dropped.
+        If DBCon.State <> Data.ConnectionState.Open Then Return
         command.CommandText = DBConstants.INSERT_QUERY
         With command.Parameters
             .Add(New SQLiteParameter(DBConstants.COLUMN_PLACEHOLDER_NAME, obfuscateString(name)))
@@ -101,7 +104,10 @@ error_handler:
             .Add(New SQLiteParameter(DBConstants.COLUMN_PLACEHOLDER_BOOK_ID, bookId))
         End With
 
-        command.ExecuteNonQuery()
-        CloseDB()
+        Try
+            command.ExecuteNonQuery()
+        Finally
+            CloseDB()
+        End Try
     End Sub
 End Class

@@ -106,6 +106,8 @@ Public Class UpdatesHandler
 
         Try
             temporarayDownloadFilePath = System.IO.Path.GetTempFileName()
+            ' The client is shared, so a handler from an earlier download is taken off first.
+            RemoveHandler WebClient.DownloadFileCompleted, AddressOf DownloadFileCompleted
             AddHandler WebClient.DownloadFileCompleted, AddressOf DownloadFileCompleted
             WebClient.DownloadFileAsync(New Uri(UpdateInfoJsonObj.Url), temporarayDownloadFilePath)
         Catch ex As Exception
@@ -145,7 +147,8 @@ Public Class UpdatesHandler
 
     Private Shared Function isGreaterVersion(newVersion As String, oldVersion As String) As Boolean
         If IsNothing(oldVersion) Then Return True
-        Return (Not (newVersion.CompareTo(oldVersion) <= 0))
+        ' Compared part by part as numbers, so 1.10.0 is greater than 1.9.0.
+        Return (Not (New Version(newVersion).CompareTo(New Version(oldVersion)) <= 0))
     End Function
 
     Private Shared Sub DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
@@ -168,6 +171,7 @@ Public Class UpdatesHandler
 
         'Copy the file to a different location
         FileIO.FileSystem.CopyFile(temporarayDownloadFilePath, availableFile)
+        IO.File.Delete(temporarayDownloadFilePath)
 
         'Also store the download file mapping information
         System.IO.File.WriteAllText(mappingFile, JsonParser.serializeObjectToString(UpdateInfoJsonObj))

@@ -62,9 +62,18 @@ Public Class AddInJobTests
         Assert.Equal(54.0F, doc.PageSetup.TopMargin)
         Assert.Equal(18.0F, doc.PageSetup.Gutter)
         Assert.True(doc.PageSetup.MirrorMargins)
+        ' With mirror margins the left margin is the inner one (0.75 in) and the right the outer (0.5 in).
+        Assert.Equal({54.0F, 36.0F}, {doc.PageSetup.LeftMargin, doc.PageSetup.RightMargin})
         Assert.Equal("Classic", KindleAddInUtility.getTemplateNameWithoutVersion(KindleTemplateHelper.getTemplateNameFromAttachedTemplate(doc.AttachedTemplate.Name)))
         Assert.False(Ribbon("ConvertForKindleBtn", "getEnabled"))
         Assert.True(Ribbon("ChangeTemplateButton", "getEnabled"))
+        ' Scaling that fails (every document closed once it began) logs the error and turns screen updating back on.
+        Dim worker As New ScaleFontSizeWorker()
+        While fx.Host.App.Documents.Count > 0
+            fx.Host.App.Documents(1).Close()
+        End While
+        worker.startScaling()
+        Assert.True(fx.Host.App.ScreenUpdating)
     End Sub
 
     <Fact>
@@ -247,23 +256,29 @@ Public Class AddInJobTests
     Public Sub DownloadsNewerInstallerAndPromptsOnQuit()
         Directory.CreateDirectory(fx.Updates)
         File.WriteAllText(Path.Combine(fx.Updates, "setup.exe"), "installer")
-        File.WriteAllText(Path.Combine(fx.Updates, "update.json"), "{""Version"":""9.9.9"",""Url"":""http://127.0.0.1:18766/setup.exe"",""Features"":[""New themes""]}")
-        UpdatesHandler.checkForUpdates()
-        Assert.True(fx.WaitFor(Function() File.Exists(KindleAddInUtility.getFeaturesJson())))
-        Assert.Equal("installer", File.ReadAllText(KindleAddInUtility.getAvailableInstaller()))
-        ThisAddIn.appData.FeedbackEnabled = True
-        ThisAddIn.appData.NextFeedbackPopup = Now.AddDays(-1)
-        Dim shown As New List(Of String)
-        Dialogs.Answer("RandomFeedbackForm", Sub(f)
-                                                 shown.Add(f.GetType().Name)
-                                                 Dialogs.Press(f, "MAY BE LATER")
-                                             End Sub)
-        Dialogs.Answer("AutoUpdatePopUp", Sub(f)
-                                              shown.Add(f.GetType().Name)
-                                              f.Close()
-                                          End Sub)
-        fx.Host.AddIn.RunShutdown()
-        Assert.Equal({"RandomFeedbackForm", "AutoUpdatePopUp"}, shown)
+        ' Versions compare part by part as numbers: 1.10.0 is newer than 1.9.0.
+        File.WriteAllText(Path.Combine(fx.Updates, "update.json"), "{""Version"":""1.10.0"",""Url"":""http://127.0.0.1:18766/setup.exe"",""Features"":[""New themes""]}")
+        Registry.SetValue(AddInFixture.ADDIN_KEY, "Version", "1.9.0")
+        Try
+            UpdatesHandler.checkForUpdates()
+            Assert.True(fx.WaitFor(Function() File.Exists(KindleAddInUtility.getFeaturesJson())))
+            Assert.Equal("installer", File.ReadAllText(KindleAddInUtility.getAvailableInstaller()))
+            ThisAddIn.appData.FeedbackEnabled = True
+            ThisAddIn.appData.NextFeedbackPopup = Now.AddDays(-1)
+            Dim shown As New List(Of String)
+            Dialogs.Answer("RandomFeedbackForm", Sub(f)
+                                                     shown.Add(f.GetType().Name)
+                                                     Dialogs.Press(f, "MAY BE LATER")
+                                                 End Sub)
+            Dialogs.Answer("AutoUpdatePopUp", Sub(f)
+                                                  shown.Add(f.GetType().Name)
+                                                  f.Close()
+                                              End Sub)
+            fx.Host.AddIn.RunShutdown()
+            Assert.Equal({"RandomFeedbackForm", "AutoUpdatePopUp"}, shown)
+        Finally
+            Registry.SetValue(AddInFixture.ADDIN_KEY, "Version", "1.0.0")
+        End Try
         Assert.True(ThisAddIn.appData.NextFeedbackPopup > Now)
     End Sub
 End Class

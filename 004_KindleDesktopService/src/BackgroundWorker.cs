@@ -34,9 +34,9 @@ namespace KindleDesktopService
                 try
                 {
                     string uploadFilePrefix = getUploadFileprefix();
-                    // A temp file name makes each moved name unique, e.g. "App_id_1.0_tmp12.log",
-                    // so repeated moves do not clash.
-                    uploadFilePrefix += Path.GetFileNameWithoutExtension(Path.GetTempFileName()) + Path.GetExtension(filePath);
+                    // A random file name makes each moved name unique, e.g. "App_id_1.0_k3f2x0qa.log",
+                    // so repeated moves do not clash. Unlike a temp file name, it leaves no file behind.
+                    uploadFilePrefix += Path.GetFileNameWithoutExtension(Path.GetRandomFileName()) + Path.GetExtension(filePath);
                     File.Move(filePath, Path.Combine(di.FullName, uploadFilePrefix));
                 }
                 catch (Exception e)

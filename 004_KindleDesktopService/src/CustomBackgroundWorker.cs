@@ -35,8 +35,8 @@ namespace KindleDesktopService
 
         private void timer_Elapsed(object sender, ElapsedEventArgs e, MethodInfo method)
         {
-            // Passes the registry CU_SID as the only argument, so RegistryConfig must be set.
-            object functionCallResult = method.Invoke(null, new string[] { m_appModel.RegistryConfig.CU_SID });
+            // Passes the registry CU_SID as the only argument, or null for an app without a registry section.
+            object functionCallResult = method.Invoke(null, new string[] { m_appModel.RegistryConfig?.CU_SID });
             string assemblyDetails=string.Empty;
             if (m_appModel != null)
             {
@@ -47,7 +47,7 @@ namespace KindleDesktopService
             // result.
             if (m_customAssemblyModel.ServiceAction.Equals(CustomAssemblyModel.SERVICE_ACTION.METRIC))
             {
-                KindleDesktopService.ServiceCore.MetricsProcessor.logMetric(new KindleDesktopService.ServiceCore.Metric(assemblyDetails, functionCallResult.ToString(), ""));
+                KindleDesktopService.ServiceCore.MetricsProcessor.logMetric(new KindleDesktopService.ServiceCore.Metric(assemblyDetails, Convert.ToString(functionCallResult), ""));
             }
         }
     }

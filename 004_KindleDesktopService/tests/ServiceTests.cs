@@ -170,6 +170,9 @@ namespace KindleDesktopService.Tests
 
             waitForUpload("KCA_id7_1.0_*.log", "log text");
             Assert.False(File.Exists(Path.Combine(folder, "app.log")));
+            // The unique part of the name leaves no temp file behind.
+            string unique = Path.GetFileNameWithoutExtension(Directory.GetFiles(fixture.Store, "KCA_id7_1.0_*.log").Single()).Substring("KCA_id7_1.0_".Length);
+            Assert.False(File.Exists(Path.Combine(Path.GetTempPath(), unique + ".tmp")));
         }
 
         [Fact]

@@ -24,6 +24,7 @@ Public Class CrashMonitor
         Dim registryKeyList As String() = disabledItems.GetValueNames()
 
         If IsNothing(registryKeyList) Then
+            disabledItems.Close()
             Return False
         End If
 
@@ -46,10 +47,12 @@ Public Class CrashMonitor
             ' This is a case-insensitive substring test, so any value containing the add-in name
             ' counts as a match.
             If decodedString.ToLower().Contains("kindlecreateaddin") = True Then
+                disabledItems.Close()
                 Return True
             End If
         Next
 
+        disabledItems.Close()
         Return False
     End Function
 

@@ -57,12 +57,13 @@ namespace KindleDesktopService.ServiceCore
 
         public static void uploadFile(string file)
         {
+            FileStream fs = null;
             try
             {
                 Uri targetUri = new Uri(generateUrl(Path.GetFileName(file)));
 
                 HttpWebRequest request = (HttpWebRequest)WebRequest.Create(targetUri);
-                FileStream fs = new FileStream(file, FileMode.Open);
+                fs = new FileStream(file, FileMode.Open);
                 request.Headers.Set(m_contentTypeHeaderName, m_contentTypeHeaderValue);
                 request.Headers.Set(m_deviceTypeHeaderName, DET_DEVICE_TYPE);
                 request.Headers.Set(m_DSNHeaderName, DET_DSN_NAME);
@@ -76,6 +77,7 @@ namespace KindleDesktopService.ServiceCore
                 Byte[] buffer = new Byte[fs.Length]; //Getting the length of the file
                 fs.Read(buffer, 0, (int)fs.Length);
                 s.Write(buffer, 0, (int)fs.Length);
+                s.Close();
                 fs.Close();
 
                 RequestState reqState = new RequestState();
@@ -108,7 +110,9 @@ namespace KindleDesktopService.ServiceCore
             }
             catch (Exception e)
             {
-                // Any failure is logged and counted as a metric; the file stays in the folder.
+                // Any failure is logged and counted as a metric; the file stays in the folder,
+                // closed so that a later run can open it again.
+                if (fs != null) fs.Close();
                 MetricsProcessor.logMetric(new Metric("File-upload-failed", "", ""));
 
                 LOG.logInfo("Upload file failed: " + e.Message, e.ToString());
@@ -176,7 +180,8 @@ namespace KindleDesktopService.ServiceCore
         public StringBuilder requestData;
         public byte[] bufferRead;
         public WebRequest request;
-        public WebResponse response;
+        // Written by the response callback's thread and read by uploadFile's.
+        public volatile WebResponse response;
         public Stream responseStream;
 
         public RequestState()

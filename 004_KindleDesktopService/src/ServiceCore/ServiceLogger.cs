@@ -47,7 +47,7 @@ namespace KindleDesktopService.ServiceCore
 
         /// <summary>
         /// Appends each non-null argument after a comma, e.g. ("Upload failed", "x") gives "Upload
-        /// failed, x". Each argument is cast to string, so a non-string argument throws.
+        /// failed, x". A non-string argument is written as its ToString.
         /// </summary>
         private string getLogMesssage(string msg, params object[] args)
         {
@@ -58,7 +58,7 @@ namespace KindleDesktopService.ServiceCore
                 {
                     if (args[i] != null)
                     {
-                        message = message + ", " + ((string)args[i]);
+                        message = message + ", " + args[i];
                     }
                 }
             }
