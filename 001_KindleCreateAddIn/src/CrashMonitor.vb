@@ -10,7 +10,7 @@ Public Class CrashMonitor
         Dim DisabledAddins As RegistryKey
         Dim Users As RegistryKey
         Dim savedValue As Byte()
-        Dim registryKey As String
+        Dim decodedValue As String
         Dim module_name As String
         Dim i As Integer
 
@@ -39,17 +39,17 @@ Public Class CrashMonitor
             'Loop through all the wordResiliencyKeys to find KC
             For Each module_name In myWordResiliencyKeys
                 savedValue = CType(DisabledAddins.GetValue(module_name), Byte())
-                registryKey = ""
+                decodedValue = ""
                 ' Zero bytes are dropped and every other byte becomes one character, so bytes 6B
                 ' 00 63 00 read as "kc".
                 For i = 0 To savedValue.Count - 1
                     If savedValue(i) <> 0 Then
-                        registryKey = registryKey + Convert.ToChar(savedValue(i))
+                        decodedValue = decodedValue + Convert.ToChar(savedValue(i))
                     End If
                 Next
                 ' Case-insensitive substring match, so the name may sit anywhere in the decoded
                 ' text.
-                If registryKey.ToLower.Contains("kindlecreateaddin") Then
+                If decodedValue.ToLower.Contains("kindlecreateaddin") Then
                     'If the Disabled Item Reg Key is kindleCreateAddIn, then KC is disabled
                     'no need to loop through the other keys
                     DisabledAddins.Close()
@@ -62,8 +62,6 @@ Public Class CrashMonitor
     End Function
 
     Public Shared Function isAppDisabled(userSID As String) As Boolean
-
-        Dim disabled As Boolean = False
 
         ' The empty branches fall through to Return True. Versions are checked in order 14.0,
         ' 15.0, 16.0, stopping at the first that reports the add-in disabled.
