@@ -9,9 +9,7 @@ Public Class ConfigGenerator
     Private Shared m_appModel As AppModel
 
     Public Shared Function getInstalledUserSID() As String
-        Dim WindowsId As String = Nothing
-        WindowsId = WindowsIdentity.GetCurrent().User.ToString()
-        Return WindowsId
+        Return WindowsIdentity.GetCurrent().User.ToString()
     End Function
 
     Public Shared Sub populateAppModel()
@@ -69,10 +67,9 @@ Public Class ConfigGenerator
 
     End Sub
 
-    Public Shared Function serializeAppModel()
+    Public Shared Function serializeAppModel() As String
         Dim jSerializer As New JavaScriptSerializer()
-        Dim serializedConfigData = jSerializer.Serialize(m_appModel)
-        Return serializedConfigData
+        Return jSerializer.Serialize(m_appModel)
     End Function
 
     Public Shared Sub init()
