@@ -85,7 +85,7 @@ Public Module Common
     Public Const NOT_CONNECTED As String = "No internet connection. Connect and try again."
     Public Const GUTTER_CHANGE_MESSAGE As String = "The gutter of your book changes with its page count."
     Public Const TEMPLATE_PROPERTIES_NOT_LOADED As String = "The template information could not be loaded."
-    Public Const NO_BOOT_TITLE_AND_AUTHOR_NAME_FOUND As String = "Mark a Book Title and an Author Name to insert the header."
+    Public Const NO_BOOK_TITLE_AND_AUTHOR_NAME_FOUND As String = "Mark a Book Title and an Author Name to insert the header."
     Public Const NO_BOOK_TITLE_FOUND As String = "Mark a Book Title to insert the header."
     Public Const NO_AUTHOR_NAME_FOUND As String = "Mark an Author Name to insert the header."
     Public Const NO_TITLE_PAGE_FOUND_FOR_FOOTER As String = "Mark a Chapter Title or a Page Title to insert page numbers."

@@ -10,9 +10,7 @@ Public Class ConfigGenerator
     ''' service can read this user's registry hive.
     ''' </summary>
     Public Shared Function getInstalledUserSID() As String
-        Dim sid As String = Nothing
-        sid = System.Security.Principal.WindowsIdentity.GetCurrent().User.ToString()
-        Return sid
+        Return System.Security.Principal.WindowsIdentity.GetCurrent().User.ToString()
     End Function
 
     ''' <summary>
@@ -72,7 +70,7 @@ Public Class ConfigGenerator
         m_appModel.CustomAssemblies = l_CustomAssemblyList
     End Sub
 
-    Public Shared Function serializeAppModel()
+    Public Shared Function serializeAppModel() As String
         Dim jsonSerializer As New JavaScriptSerializer()
         Return jsonSerializer.Serialize(m_appModel)
     End Function

@@ -18,16 +18,16 @@ Public Class FeedbackHandler
     ''' </summary>
     ''' <returns>File path of feedback zip file</returns>
     Public Function getFeedbackZipFile() As String
-        Dim zipFileDir As String = Nothing
+        Dim zipFilePath As String = Nothing
         Dim feedbackDir As DirectoryInfo =
-            Directory.CreateDirectory(Path.Combine(KindleAddInUtility.getProgramFolder(), CStr(Common.FEEDBACK_DIR)))
+            Directory.CreateDirectory(Path.Combine(KindleAddInUtility.getProgramFolder(), Common.FEEDBACK_DIR))
         Dim feedbackFilesDir As DirectoryInfo = Directory.CreateDirectory(Path.Combine(feedbackDir.FullName,
-                                                                                        CStr(Common.FEEDBACK_FILES_DIR)))
+                                                                                        Common.FEEDBACK_FILES_DIR))
         ' The name has one-second resolution (yyyyMMdd_HHmmss), so two calls in the same second
         ' write to the same file, and WriteAllText overwrites it.
         Dim feedbackFileName As String = Path.Combine(feedbackFilesDir.FullName,
-                                                      CStr(Now.ToString("yyyyMMdd_HHmmss") &
-                                                           Common.FEEDBACK_FILE_EXTENSION))
+                                                      Now.ToString("yyyyMMdd_HHmmss") &
+                                                           Common.FEEDBACK_FILE_EXTENSION)
         AppId = KindleAddInUtility.GetAppID()
         AppVersion = KindleAddInUtility.getCurrentVersion()
         ' The Date is converted to text using the current culture's format.
@@ -35,22 +35,22 @@ Public Class FeedbackHandler
         Try
             Dim jsonContent As String = JsonParser.serializeObjectToString(Me)
             File.WriteAllText(feedbackFileName, jsonContent)
-            zipFileDir = Path.Combine(feedbackDir.FullName,
-                                      CStr(String.Concat(AppId + "_", Now.ToString("yyyyMMdd_HHmmss")) &
-                                           Common.FEEDBACK_ZIP_FILE_SUFFIX))
+            zipFilePath = Path.Combine(feedbackDir.FullName,
+                                      String.Concat(AppId + "_", Now.ToString("yyyyMMdd_HHmmss")) &
+                                           Common.FEEDBACK_ZIP_FILE_SUFFIX)
             ' Zips everything in the files folder, including files left by earlier runs that
             ' failed, because the folder is only removed after success.
-            ZipFile.CreateFromDirectory(feedbackFilesDir.FullName, zipFileDir)
+            ZipFile.CreateFromDirectory(feedbackFilesDir.FullName, zipFilePath)
         Catch ex As Exception
             ' On failure, the error is logged rather than thrown, and Nothing is returned. The
             ' folder creation above sits outside this Try.
-            zipFileDir = Nothing
+            zipFilePath = Nothing
             MetricManager.logMetric(New Metric("ERROR", ex.ToString(), ""))
         End Try
         ' The files folder is deleted only once a zip exists, so failed feedback stays on disk.
-        If Not IsNothing(zipFileDir) Then
+        If Not IsNothing(zipFilePath) Then
             Directory.Delete(feedbackFilesDir.FullName, recursive:=True)
         End If
-        Return zipFileDir
+        Return zipFilePath
     End Function
 End Class

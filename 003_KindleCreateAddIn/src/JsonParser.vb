@@ -6,7 +6,7 @@ Class JsonParser
         Return (jsonSerializer.Deserialize(Of T)(jsonString))
     End Function
 
-    Public Shared Function serializeObjectToString(Of T)(obj As T)
+    Public Shared Function serializeObjectToString(Of T)(obj As T) As String
         Return (jsonSerializer.Serialize(obj))
     End Function
 

@@ -2,7 +2,7 @@ Imports System
 Imports NLog
 ''' <summary>
 ''' Wraps one NLog logger named by LOGGER_NAME. All four levels build their text through
-''' getLogMesssage, so NLog receives a finished string and never applies its own placeholder
+''' getLogMessage, so NLog receives a finished string and never applies its own placeholder
 ''' formatting.
 ''' </summary>
 Public Class KCALogger
@@ -31,7 +31,7 @@ Public Class KCALogger
     '    @param args : Variable number of arguments to support log placeholders
     '
     Public Sub logInfo(ByVal msg As String, ByVal ParamArray args() As Object)
-        m_Logger.Info(getLogMesssage(msg, args))
+        m_Logger.Info(getLogMessage(msg, args))
     End Sub
 
     '
@@ -46,7 +46,7 @@ Public Class KCALogger
     '
 
     Public Sub logWarn(ByVal msg As String, ByVal ParamArray args() As Object)
-        m_Logger.Warn(getLogMesssage(msg, args))
+        m_Logger.Warn(getLogMessage(msg, args))
     End Sub
     '    
     '    Represents DEBUG level logs for KCA Add In internal debug and error logging
@@ -59,7 +59,7 @@ Public Class KCALogger
     '    @param args : Variable number of arguments to support log placeholders
     '
     Public Sub logDebug(ByVal msg As String, ByVal ParamArray args() As Object)
-        m_Logger.Debug(getLogMesssage(msg, args))
+        m_Logger.Debug(getLogMessage(msg, args))
     End Sub
     '    
     '    Represents ERROR level logs for KCA Add In internal debug and error logging
@@ -72,7 +72,7 @@ Public Class KCALogger
     '    @param args : Variable number of arguments to support log placeholders
     '
     Public Sub logError(ByVal msg As String, ByVal ParamArray args() As Object)
-        m_Logger.Error(getLogMesssage(msg, args))
+        m_Logger.Error(getLogMessage(msg, args))
     End Sub
 
     ''' <summary>
@@ -80,7 +80,7 @@ Public Class KCALogger
     ''' " using ToString, and Nothing args are dropped. For example, ("Saved", "a", Nothing, 3)
     ''' gives "Saved, a, 3".
     ''' </summary>
-    Private Function getLogMesssage(ByVal msg As String, ByVal ParamArray args As Object()) As String
+    Private Function getLogMessage(ByVal msg As String, ByVal ParamArray args As Object()) As String
         Dim logMsg As String = msg
 
         ' This is Nothing only when a caller passes an explicit Nothing array. An empty ParamArray

@@ -6,28 +6,28 @@ Imports System.Text.RegularExpressions
 Public Class KTemplateTrimSize
 
     '    constants for trim  sizes
-    Public Shared ReadOnly SIX_CROSS_NINE = "6x9"
-    Public Shared ReadOnly EIGHTPOINTFIVE_CROSS_ELEVEN = "8.5x11"
-    Private Shared _mTrimSizeMap As List(Of String)
+    Public Shared ReadOnly SIX_CROSS_NINE As String = "6x9"
+    Public Shared ReadOnly EIGHTPOINTFIVE_CROSS_ELEVEN As String = "8.5x11"
+    Private Shared _mTrimSizeList As List(Of String)
 
-    '    map initialization for trim sizes of templates
+    '    list of the trim sizes of templates
     '    simple list with no name
     Shared Sub New()
 
-        _mTrimSizeMap = New List(Of String)
+        _mTrimSizeList = New List(Of String)
         '   6 x 9
-        _mTrimSizeMap.Add(SIX_CROSS_NINE)
+        _mTrimSizeList.Add(SIX_CROSS_NINE)
         '   8.5 x 11 trims size
-        _mTrimSizeMap.Add(EIGHTPOINTFIVE_CROSS_ELEVEN)
+        _mTrimSizeList.Add(EIGHTPOINTFIVE_CROSS_ELEVEN)
     End Sub
 
-    '    return false if trimSize in null or not found in the map
+    '    return false if trimSize in null or not found in the list
     '    return true otherwise
     '    
     Public Shared Function isTrimSizeSupported(ByVal trimSize As String) As Boolean
         ' List.Contains accepts Nothing without throwing, so this check only returns False early.
         If IsNothing(trimSize) OrElse
-                Not _mTrimSizeMap.Contains(trimSize) Then
+                Not _mTrimSizeList.Contains(trimSize) Then
             Return False
         End If
         Return True

@@ -7,25 +7,25 @@ Public Class KTemplateVersion
 
     ' template version
     Public Shared ReadOnly TEMPLATE_VERSION As String = "1.0"
-    Private Shared _mTemplateVersionMap As List(Of String)
+    Private Shared _mTemplateVersionList As List(Of String)
 
     '
-    '    map initialization for versions of templates
+    '    list of the versions of templates
     '    simple list with no value and just a version check
     '
     Shared Sub New()
-        _mTemplateVersionMap = New List(Of String)
-        _mTemplateVersionMap.Add(TEMPLATE_VERSION)
+        _mTemplateVersionList = New List(Of String)
+        _mTemplateVersionList.Add(TEMPLATE_VERSION)
     End Sub
 
     '
-    '    return false if template version is null or not found in the map
+    '    return false if template version is null or not found in the list
     '    return true otherwise
     '    
-    Public Shared Function isTemplateVersionSupported(ByVal version As String)
+    Public Shared Function isTemplateVersionSupported(ByVal version As String) As Boolean
         ' Nothing is rejected here before the list lookup.
         If IsNothing(version) OrElse
-                Not _mTemplateVersionMap.Contains(version) Then
+                Not _mTemplateVersionList.Contains(version) Then
             Return False
         End If
         Return True

@@ -10,7 +10,6 @@ Imports Microsoft.Win32
 
 Imports Word = Microsoft.Office.Interop.Word
 Imports Microsoft.Office.Core
-Imports KindleDesktopService.Enums
 
 ''' <summary>
 ''' Shared helpers for the add-in; all members are Shared, and APP_ID stays Nothing until SetAppId
@@ -25,7 +24,7 @@ Public Class KindleAddInUtility
     ''' Returns Nothing after logging when the add-in's Word application can't be reached, so
     ''' callers must check the result.
     ''' </summary>
-    Public Shared Function GetApplicationObject()
+    Public Shared Function GetApplicationObject() As Word.Application
         Dim application As Word.Application = Nothing
         Try
             application = Globals.ThisAddIn.Application
@@ -55,7 +54,7 @@ Public Class KindleAddInUtility
     ''' <summary>
     ''' Returns Nothing after logging, the same way GetActiveDocument does.
     ''' </summary>
-    Public Shared Function GetSelection()
+    Public Shared Function GetSelection() As Word.Selection
         Dim selection As Word.Selection = Nothing
         Dim application As Word.Application = GetApplicationObject()
         Try
@@ -80,11 +79,10 @@ Public Class KindleAddInUtility
     ''' A missing "install" value reads as True. The first call writes False, so every later call
     ''' returns False until that value is reset.
     ''' </summary>
-    Public Shared Function isFirstLaunchOfCurrentVersion()
+    Public Shared Function isFirstLaunchOfCurrentVersion() As Boolean
         Dim isFirstLaunch As Boolean = False
-        Dim currentVersion As String = getCurrentVersion()
-        Dim registryVersion As Boolean = My.Computer.Registry.GetValue(FIRST_LOAD_REGISTRY_DATA, "install", True)
-        If registryVersion Then
+        Dim installFlag As Boolean = My.Computer.Registry.GetValue(FIRST_LOAD_REGISTRY_DATA, "install", True)
+        If installFlag Then
             isFirstLaunch = True
             My.Computer.Registry.SetValue(FIRST_LOAD_REGISTRY_DATA, "install", False)
         End If
@@ -106,8 +104,7 @@ Public Class KindleAddInUtility
     End Sub
 
     Public Shared Function getCurrentVersion() As String
-        Dim currentVersion As String = My.Computer.Registry.GetValue(FIRST_LOAD_REGISTRY_DATA, VERSION_REGISTRY_DATA, Nothing)
-        Return currentVersion
+        Return My.Computer.Registry.GetValue(FIRST_LOAD_REGISTRY_DATA, VERSION_REGISTRY_DATA, Nothing)
     End Function
     ''' <summary>
     ''' Gives "version_appId". It depends on APP_ID having been set by SetAppId first.
@@ -127,7 +124,6 @@ Public Class KindleAddInUtility
         selection.TypeParagraph()
         undoRecord.EndCustomRecord()
         GetActiveDocument().Undo()
-        Dim filePath As String
         If Not doc.Saved Then
             Dim result As MsgBoxResult = MsgBox(MSG_DOC_NOT_SAVED, MsgBoxStyle.YesNo, "SAVE FOR PREVIEW")
             If result = MsgBoxResult.Yes Then
@@ -141,28 +137,24 @@ Public Class KindleAddInUtility
                 End If
             End If
         End If
-        filePath = doc.FullName
-        Return filePath
+        Return doc.FullName
     End Function
 
     Public Shared Function getProgramFolder() As String
-        Dim programFolder As String = System.IO.Path.Combine(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "KindleAddIn")
-        Return programFolder
+        Return System.IO.Path.Combine(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "KindleAddIn")
     End Function
 
     Public Shared Function getFeaturesJson() As String
-        Dim json As String = System.IO.Path.Combine(KindleAddInUtility.getProgramFolder(), UPDATES_JSON_LOCATION)
-        Return json
+        Return System.IO.Path.Combine(KindleAddInUtility.getProgramFolder(), UPDATES_JSON_LOCATION)
     End Function
 
     Public Shared Function getAvailableInstaller() As String
-        Dim installer As String = System.IO.Path.Combine(KindleAddInUtility.getProgramFolder(), UPDATES_EXE_LOCATION)
-        Return installer
+        Return System.IO.Path.Combine(KindleAddInUtility.getProgramFolder(), UPDATES_EXE_LOCATION)
     End Function
 
     Public Shared Sub closeAllDocuments()
-        Dim rapp As Object = GetApplicationObject()
-        With rapp
+        Dim application As Object = GetApplicationObject()
+        With application
             ' Each close shrinks the collection, so index 1 always refers to the next open
             ' document. Each close prompts the user to save changes.
             Do While .Documents.Count <> 0
@@ -171,8 +163,8 @@ Public Class KindleAddInUtility
         End With
     End Sub
 
-    Public Shared Function getCommonName(styleName As String)
-        Dim commonName As Object = ""
+    Public Shared Function getCommonName(styleName As String) As String
+        Dim commonName As String = ""
         For index As Integer = 1 To styleName.Length - 1
             If System.Char.IsUpper(styleName(index)) Then
                 commonName = commonName & " "
@@ -227,7 +219,7 @@ Public Class KindleAddInUtility
     ''' <summary>
     ''' Any exception from the ping counts as not being an internal user.
     ''' </summary>
-    Public Shared Function CheckInternelUser() As Boolean
+    Public Shared Function CheckInternalUser() As Boolean
         Try
             My.Computer.Network.Ping("intranet.example")
             Return True
@@ -240,13 +232,13 @@ Public Class KindleAddInUtility
     ''' The book ID is created lazily. Reading a missing custom property throws, so the catch stores
     ''' a new GUID under BOOK_PROPERTY_NAME and logs a NewBook metric.
     ''' </summary>
-    Public Shared Function getBookId()
+    Public Shared Function getBookId() As String
         Dim bookId As String
         Dim doc As Word.Document = GetActiveDocument()
         If IsNothing(doc) Then
             Return String.Empty
         End If
-        Dim docProperties As DocumentProperties = (CType(doc.CustomDocumentProperties, DocumentProperties))
+        Dim docProperties As DocumentProperties = CType(doc.CustomDocumentProperties, DocumentProperties)
         Try
             bookId = CStr(docProperties.Item(BOOK_PROPERTY_NAME).Value)
         Catch ex As Exception
@@ -256,7 +248,7 @@ Public Class KindleAddInUtility
         End Try
         Return bookId
     End Function
-    Public Shared Function getTemplateNameWithoutVersion(templateName As String)
+    Public Shared Function getTemplateNameWithoutVersion(templateName As String) As String
         ' Strips only the literal "-1.0"; names with any other version are returned unchanged.
         Return Replace(templateName, "-1.0", "")
     End Function
@@ -269,12 +261,11 @@ Public Class KindleAddInUtility
         executingFilePath = uri.LocalPath()
         ' CodeBase is a file URI, so LocalPath turns it into a path. The three GetDirectoryName
         ' calls return the folder two levels above the one holding the assembly.
-        Dim baseDirectory As String = System.IO.Path.GetDirectoryName(System.IO.Path.GetDirectoryName(System.IO.Path.GetDirectoryName(executingFilePath)))
-        Return baseDirectory
+        Return System.IO.Path.GetDirectoryName(System.IO.Path.GetDirectoryName(System.IO.Path.GetDirectoryName(executingFilePath)))
     End Function
 
     Public Shared Function getGutterValue() As Double
-        Dim application As Word.Application = CType(GetApplicationObject(), Word.Application)
+        Dim application As Word.Application = GetApplicationObject()
         Dim gutter As Double
         Dim pageCount As Integer = getPageCount()
         ' Case 400 To 600 includes both ends. At 72 points per inch the gutters are 18 points
@@ -381,7 +372,7 @@ Public Class KindleAddInUtility
         Return False
     End Function
 
-    Public Shared Function isValidAuthorName(authorName As String)
+    Public Shared Function isValidAuthorName(authorName As String) As Boolean
         ' Nothing also equals String.Empty under VB comparison, so a null name is rejected too.
         If authorName = String.Empty Then
             Return False
@@ -389,7 +380,7 @@ Public Class KindleAddInUtility
         Return True
     End Function
 
-    Public Shared Function isValidBookTitle(bookTitle As String)
+    Public Shared Function isValidBookTitle(bookTitle As String) As Boolean
         If bookTitle = String.Empty Then
             Return False
         End If
@@ -458,25 +449,25 @@ Public Class KindleAddInUtility
     ''' Binary search over the inclusive range lowPtr to highPtr. The array must be sorted
     ''' ascending. Returns Nothing when every element is greater than key.
     ''' </summary>
-    Private Shared Function getLargestIndexSmallerThanKey(Array As Single(), key As Single, lowPtr As Integer, highPtr As Integer)
+    Private Shared Function getLargestIndexSmallerThanKey(sortedArray As Single(), key As Single, lowPtr As Integer, highPtr As Integer)
         Dim midPtr As Integer = CInt(lowPtr + Math.Floor((highPtr - lowPtr) / 2))
 
         If midPtr = lowPtr Then
-            If Array.ElementAt(midPtr) > key Then
+            If sortedArray.ElementAt(midPtr) > key Then
                 Return Nothing
             End If
         End If
 
-        If Array.ElementAt(midPtr) <= key Then
-            If midPtr = highPtr OrElse Array.ElementAt(midPtr + 1) > key Then
+        If sortedArray.ElementAt(midPtr) <= key Then
+            If midPtr = highPtr OrElse sortedArray.ElementAt(midPtr + 1) > key Then
                 Return midPtr
             End If
         End If
 
-        If Array.ElementAt(midPtr) <= key Then
-            Return getLargestIndexSmallerThanKey(Array, key, midPtr + 1, highPtr)
+        If sortedArray.ElementAt(midPtr) <= key Then
+            Return getLargestIndexSmallerThanKey(sortedArray, key, midPtr + 1, highPtr)
         Else
-            Return getLargestIndexSmallerThanKey(Array, key, lowPtr, midPtr)
+            Return getLargestIndexSmallerThanKey(sortedArray, key, lowPtr, midPtr)
         End If
     End Function
 
@@ -484,25 +475,25 @@ Public Class KindleAddInUtility
     ''' Binary search over the inclusive range lowPtr to highPtr. The array must be sorted
     ''' ascending. Returns Nothing when every element is below key.
     ''' </summary>
-    Private Shared Function getSmallestIndexGreaterThanKey(Array As Single(), key As Single, lowPtr As Integer, highPtr As Integer)
+    Private Shared Function getSmallestIndexGreaterThanKey(sortedArray As Single(), key As Single, lowPtr As Integer, highPtr As Integer)
         Dim midPtr As Integer = CInt(lowPtr + Math.Floor((highPtr - lowPtr) / 2))
 
         If midPtr = highPtr Then
-            If Array.ElementAt(midPtr) < key Then
+            If sortedArray.ElementAt(midPtr) < key Then
                 Return Nothing
             End If
         End If
 
-        If Array.ElementAt(midPtr) >= key Then
-            If midPtr = lowPtr OrElse Array.ElementAt(midPtr - 1) < key Then
+        If sortedArray.ElementAt(midPtr) >= key Then
+            If midPtr = lowPtr OrElse sortedArray.ElementAt(midPtr - 1) < key Then
                 Return midPtr
             End If
         End If
 
-        If Array.ElementAt(midPtr) <= key Then
-            Return getSmallestIndexGreaterThanKey(Array, key, midPtr + 1, highPtr)
+        If sortedArray.ElementAt(midPtr) <= key Then
+            Return getSmallestIndexGreaterThanKey(sortedArray, key, midPtr + 1, highPtr)
         Else
-            Return getSmallestIndexGreaterThanKey(Array, key, lowPtr, midPtr)
+            Return getSmallestIndexGreaterThanKey(sortedArray, key, lowPtr, midPtr)
         End If
     End Function
 
@@ -562,7 +553,7 @@ Public Class KindleAddInUtility
     ''' Every call goes through SetAppId. After the first call, that only reads the stored ID back
     ''' from the registry.
     ''' </summary>
-    Public Shared Function GetAppID()
+    Public Shared Function GetAppID() As String
         SetAppId()
 
         Return APP_ID

@@ -10,7 +10,7 @@ Public Class LoggerInstance
         If IsNothing(m_kcaLogger) Then
             '    
             '   Return new at first time. Subsequently they return the old instance.
-            '   This is a singleton class, thously only one instance is created.
+            '   This is a singleton class, thus only one instance is created.
             '    
             m_kcaLogger = New KCALogger()
         End If

@@ -1092,7 +1092,7 @@ PROC_ERR:
         Dim authorNameExists As Boolean = KindleAddInUtility.checkStyleExistence(StyleConstants.KAUTHOR_NAME)
         ' Shows one message naming what is missing. Returns True only when both styles exist.
         If (Not bookTitleExists And Not authorNameExists) Then
-            MsgBox(Common.NO_BOOT_TITLE_AND_AUTHOR_NAME_FOUND)
+            MsgBox(Common.NO_BOOK_TITLE_AND_AUTHOR_NAME_FOUND)
             Return False
         ElseIf (Not bookTitleExists) Then
             MsgBox(Common.NO_BOOK_TITLE_FOUND)

@@ -13,15 +13,15 @@ Public Class Metric
         _bookId = bookId
     End Sub
 
-    Public Function getMetricName()
+    Public Function getMetricName() As String
         Return _metricName
     End Function
 
-    Public Function getMetricValue()
+    Public Function getMetricValue() As String
         Return _metricValue
     End Function
 
-    Public Function getBookId()
+    Public Function getBookId() As String
         Return _bookId
     End Function
 End Class

@@ -52,7 +52,7 @@ Public Class MetricManager
             If metrics <> "" Then
                 ' All pending metrics travel in the URL of a GET request, appended to
                 ' FORESTER_URL.
-                Dim newLogsUri As Uri = New Uri(CStr(Common.FORESTER_URL) + metrics)
+                Dim newLogsUri As Uri = New Uri(Common.FORESTER_URL + metrics)
                 Try
                     SendRequest(newLogsUri, "application/json", "GET")
                 Catch ex As Exception

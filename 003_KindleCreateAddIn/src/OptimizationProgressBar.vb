@@ -44,13 +44,11 @@ Class OptimizationProgressBar
     Public Function getOptimizedPercent() As Integer
         ' Value 3 of Maximum 12 gives 25. Convert.ToInt32 rounds halves to even, so 12.5 becomes
         ' 12.
-        Dim optimizedPercent As Integer = Convert.ToInt32((CDbl(optimizeProgressBar.Value) / CDbl(optimizeProgressBar.Maximum)) * 100)
-        Return optimizedPercent
+        Return Convert.ToInt32((optimizeProgressBar.Value / optimizeProgressBar.Maximum) * 100)
     End Function
 
     Public Function getLabelText() As String
-        Dim labelText As String = Common.OPTIMIZE_LABEL & getOptimizedPercent() & "%"
-        Return labelText
+        Return Common.OPTIMIZE_LABEL & getOptimizedPercent() & "%"
     End Function
 
     Public Sub CloseForm()

@@ -68,7 +68,6 @@ error_handler:
 
     Public Shared Function getMetricsString() As String
         Dim result As String = ""
-        Dim metricList As New List(Of Metric)
         command.Connection = DBCon
 
         command.CommandText = DBConstants.SELECT_QUERY

@@ -35,13 +35,11 @@ Public Class StyleApplicationHelper
     End Sub
 
     Private Sub removeSpacesAfterParagraphBreak(range As Word.Range)
-        Dim replaceText = Common.LEADING_SPACES_AND_TABS
-        KindleAddInUtility.findAndReplace(range, replaceText, Common.PARAGRAPH_BREAK_CHARACTER)
+        KindleAddInUtility.findAndReplace(range, Common.LEADING_SPACES_AND_TABS, Common.PARAGRAPH_BREAK_CHARACTER)
     End Sub
 
     Private Sub removeSpacesBeforeParagraphBreak(range As Word.Range)
-        Dim replaceText = Common.TRAILING_SPACES_AND_TABS
-        KindleAddInUtility.findAndReplace(range, replaceText, Common.PARAGRAPH_BREAK_CHARACTER)
+        KindleAddInUtility.findAndReplace(range, Common.TRAILING_SPACES_AND_TABS, Common.PARAGRAPH_BREAK_CHARACTER)
     End Sub
     ''' <summary>
     ''' Styles whole paragraphs: the selection grows to the paragraphs it touches (a first-paragraph

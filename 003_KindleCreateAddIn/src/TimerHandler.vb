@@ -3,7 +3,6 @@ Public Class TimerHandler
 
     Sub New(ByVal TickValue As Integer)
         xTimer = New Windows.Forms.Timer
-        xTimer = New Windows.Forms.Timer
         xTimer.Interval = TickValue
     End Sub
     Public Sub StartTimer()

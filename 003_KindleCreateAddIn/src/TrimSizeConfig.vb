@@ -1,7 +1,7 @@
 Public Class TrimSizeConfig
     Inherits GetStartedConfig
 
-    Public Sub New(ByVal m_currentTrimSize As String)
+    Public Sub New(ByVal currentTrimSize As String)
         WidthPercent = 45
         HeightPercent = 70
         NavigateButtonText = "APPLY"
@@ -10,7 +10,7 @@ Public Class TrimSizeConfig
         ' The first equal entry wins. With no match, DefaultTrimSizeIndex keeps its inherited
         ' value. A Nothing size throws, because Equals is called on it.
         For i As Integer = 0 To TrimSizeOptions.Count - 1 Step 1
-            If m_currentTrimSize.Equals(TrimSizeOptions.Item(i)) Then
+            If currentTrimSize.Equals(TrimSizeOptions.Item(i)) Then
                 DefaultTrimSizeIndex = i
                 Exit For
             End If

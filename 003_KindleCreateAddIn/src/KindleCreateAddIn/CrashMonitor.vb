@@ -21,20 +21,20 @@ Public Class CrashMonitor
             Return False
         End If
 
-        Dim registryKeyList As String() = disabledItems.GetValueNames()
+        Dim valueNames As String() = disabledItems.GetValueNames()
 
-        If IsNothing(registryKeyList) Then
+        If IsNothing(valueNames) Then
             disabledItems.Close()
             Return False
         End If
 
-        For Each disabledItemRegistryKey As String In registryKeyList
+        For Each valueName As String In valueNames
             Dim binaryValue As Byte()
             Dim decodedString As String
             Dim i As Integer
 
             ' Each value is expected to be binary, and any other type makes this cast throw.
-            binaryValue = CType(disabledItems.GetValue(disabledItemRegistryKey), Byte())
+            binaryValue = CType(disabledItems.GetValue(valueName), Byte())
             decodedString = String.Empty
 
             ' Collect the non-zero bytes of the binary value into a string.
@@ -46,7 +46,7 @@ Public Class CrashMonitor
 
             ' This is a case-insensitive substring test, so any value containing the add-in name
             ' counts as a match.
-            If decodedString.ToLower().Contains("kindlecreateaddin") = True Then
+            If decodedString.ToLower().Contains("kindlecreateaddin") Then
                 disabledItems.Close()
                 Return True
             End If
@@ -62,9 +62,9 @@ Public Class CrashMonitor
     Public Shared Function isAppDisabled(ByVal userSID As String) As Boolean
         Dim appDisabled As Boolean = False
         If Not checkRegistryEntry(userSID, "14.0") AndAlso Not checkRegistryEntry(userSID, "15.0") AndAlso Not checkRegistryEntry(userSID, "16.0") Then
-            appDisabled = 0
+            appDisabled = False
         Else
-            appDisabled = 1
+            appDisabled = True
         End If
 
         Return appDisabled
