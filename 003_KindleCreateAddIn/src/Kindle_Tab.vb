@@ -76,7 +76,7 @@ Public Class Kindle_Tab
         ribbon.Invalidate()
     End Sub
 
-    Public Shared Function getIsKindleBook()
+    Public Shared Function getIsKindleBook() As Boolean
         Return isKindleBook
     End Function
 
@@ -421,8 +421,8 @@ Public Class Kindle_Tab
     ''' The parameter is the item index. It is mapped to the style identifier first, and the
     ''' asset is then chosen for the current theme.
     ''' </summary>
-    Public Function GetItemImage(ByVal control As IRibbonControl, ByVal selectedID As Integer) As Bitmap
-        Dim imageId As String = KindleTemplateHelper.getAssetForStyle(GetItemId(control, selectedID), currentTemplate)
+    Public Function GetItemImage(ByVal control As IRibbonControl, ByVal index As Integer) As Bitmap
+        Dim imageId As String = KindleTemplateHelper.getAssetForStyle(GetItemId(control, index), currentTemplate)
         Return KindleAddInUtility.getImage(imageId)
     End Function
 
@@ -430,24 +430,24 @@ Public Class Kindle_Tab
         Return Macros.getElement()
     End Function
 
-    Public Function GetItemScreenTip(ByVal control As IRibbonControl, ByVal selectedID As Integer) As String
+    Public Function GetItemScreenTip(ByVal control As IRibbonControl, ByVal index As Integer) As String
         Dim returnItem As String = ""
         Select Case control.Id
             Case "TitlePageElementsGallery"
                 ' Tips are matched by position. They must stay in the same order as the
                 ' identifiers in GetItemId, or a slot shows another style's tip. An index past
                 ' the list gives Nothing rather than the empty default.
-                returnItem = Choose(selectedID + 1, _
+                returnItem = Choose(index + 1, _
                                     Common.SCREEN_TIP_BOOK_TITLE, Common.SCREEN_TIP_BOOK_SUBTITLE, _
                                     Common.SCREEN_TIP_AUTHOR_NAME, Common.SCREEN_TIP_PART_TITLE, _
                                     Common.SCREEN_TIP_PART_SUBTITLE)
             Case "BookStartandEndElementsGallery"
-                returnItem = Choose(selectedID + 1, _
+                returnItem = Choose(index + 1, _
                                     Common.SCREEN_TIP_PAGE_TITLE, Common.SCREEN_TIP_FIRST_PARAGRAPH, _
                                     Common.SCREEN_TIP_OPENING_QUOTE, Common.SCREEN_TIP_OPENING_QUOTE_CREDIT, _
                                     Common.SCREEN_TIP_DEDICATION, Common.SCREEN_TIP_COPYRIGHT_TEXT)
             Case "BookBodyElementsGallery"
-                returnItem = Choose(selectedID + 1, _
+                returnItem = Choose(index + 1, _
                                     Common.SCREEN_TIP_CHAPTER_TITLE, Common.SCREEN_TIP_CHAPTER_SUBTITLE, _
                                     Common.SCREEN_TIP_CHAPTER_FIRST_PARAGRAPH, Common.SCREEN_TIP_BLOCK_QUOTE, _
                                     Common.SCREEN_TIP_POEM, Common.SCREEN_TIP_CHAPTER_QUOTE, _
@@ -459,21 +459,21 @@ Public Class Kindle_Tab
         Return returnItem
     End Function
 
-    Public Function GetItemSuperTip(ByVal control As IRibbonControl, ByVal selectedID As Integer) As String
+    Public Function GetItemSuperTip(ByVal control As IRibbonControl, ByVal index As Integer) As String
         Dim returnItem As String = ""
         Select Case control.Id
             Case "TitlePageElementsGallery"
-                returnItem = Choose(selectedID + 1, _
+                returnItem = Choose(index + 1, _
                                     Common.SUPER_TIP_BOOK_TITLE, Common.SUPER_TIP_BOOK_SUBTITLE, _
                                     Common.SUPER_TIP_AUTHOR_NAME, Common.SUPER_TIP_PART_TITLE, _
                                     Common.SUPER_TIP_PART_SUBTITLE)
             Case "BookStartandEndElementsGallery"
-                returnItem = Choose(selectedID + 1, _
+                returnItem = Choose(index + 1, _
                                     Common.SUPER_TIP_PAGE_TITLE, Common.SUPER_TIP_FIRST_PARAGRAPH, _
                                     Common.SUPER_TIP_OPENING_QUOTE, Common.SUPER_TIP_OPENING_QUOTE_CREDIT, _
                                     Common.SUPER_TIP_DEDICATION, Common.SUPER_TIP_COPYRIGHT_TEXT)
             Case "BookBodyElementsGallery"
-                returnItem = Choose(selectedID + 1, _
+                returnItem = Choose(index + 1, _
                                     Common.SUPER_TIP_CHAPTER_TITLE, Common.SUPER_TIP_CHAPTER_SUBTITLE, _
                                     Common.SUPER_TIP_CHAPTER_FIRST_PARAGRAPH, Common.SUPER_TIP_BLOCK_QUOTE, _
                                     Common.SUPER_TIP_POEM, Common.SUPER_TIP_CHAPTER_QUOTE, _

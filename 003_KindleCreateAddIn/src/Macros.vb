@@ -43,7 +43,6 @@ PROC_ERR:
 
     'This function makes line spacing normal by setting line spacing in points to 1 line.
     Private Sub normaliseLineSpacing()
-        Dim lineSpacing As Single
 
         On Error GoTo PROC_ERR
 
@@ -88,12 +87,10 @@ PROC_ERR:
     ''' </summary>
     Private Sub deleteEmptyCharacters(ByRef selection As Microsoft.Office.Interop.Word.Selection)
         Dim prev, rngPrev As Microsoft.Office.Interop.Word.Range
-        Dim bHasText As Boolean
 
         On Error GoTo PROC_ERR
 
         prev = selection.Characters.First.Previous
-        bHasText = Not (IsNothing(prev))
 
         While Not IsNothing(prev) AndAlso isEmpty(CType(prev.Text, Char))
             rngPrev = prev.Previous
@@ -184,7 +181,7 @@ PROC_ERR:
     ''' Returns the drop cap font of the attached template. The result is Nothing when the lookup
     ''' fails, since the error is only logged.
     ''' </summary>
-    Private Function getFontStyle(ByVal attachedTemplate As String) As String
+    Private Function getDropCapFontName(ByVal attachedTemplate As String) As String
         Dim templateName As String
         Dim dropCapFontname As String
 
@@ -233,13 +230,10 @@ PROC_ERR:
     ''' Only the first paragraph of the selection is examined. Whitespace and the paragraph mark
     ''' alone count as no text.
     ''' </summary>
-    Public Function checkSelectionContainsText(ByVal selection As Microsoft.Office.Interop.Word.Selection)
+    Public Function checkSelectionContainsText(ByVal selection As Microsoft.Office.Interop.Word.Selection) As Boolean
         'Checks if selection contains text
         Dim selectionText As String = selection.Paragraphs(1).Range.Text.Trim()
-        Dim containsText As Boolean
-
-        containsText = Not selectionText.Equals("")
-        Return containsText
+        Return Not selectionText.Equals("")
 
     End Function
 
@@ -248,7 +242,7 @@ PROC_ERR:
     ''' when their styles differ, and Nothing when there is no selection. Unknown styles map to the
     ''' body text name.
     ''' </summary>
-    Public Function getElement()
+    Public Function getElement() As String
 
         On Error GoTo PROC_ERR
 
@@ -365,8 +359,6 @@ PROC_ERR:
     End Function
 
     Public Sub applyStyle(ByVal styleName As String)
-        Dim protectionType As Integer
-        Dim allowFormatting As Boolean
         Dim undoActiveSection As UndoRecord
         Dim wordApplication As Microsoft.Office.Interop.Word.Application
 
@@ -414,10 +406,8 @@ PROC_ERR:
     End Sub
 
     Public Sub applyStyleWithBreaks(ByVal styleName As String)
-        Dim protectionType As Boolean
-        Dim allowFormatting As Boolean
         Dim undoActiveSection As UndoRecord
-        Dim firstPara, contentToSelect As Range
+        Dim firstPara As Range
         Dim wordApplication As Microsoft.Office.Interop.Word.Application
 
         On Error GoTo PROC_ERR
@@ -498,7 +488,7 @@ PROC_ERR:
         ' Both paths are quoted so that spaces in either one stay inside a single argument.
         Dim quote As String = Chr(34)
         Dim ShellExe As String = quote + kprPath + quote + " " + quote + currentFilePath + quote
-        Dim intProc As Integer = Shell(ShellExe, AppWinStyle.NormalFocus)
+        Shell(ShellExe, AppWinStyle.NormalFocus)
         undoActiveSection.EndCustomRecord()
 
 PROC_ERR:
@@ -529,7 +519,6 @@ PROC_ERR:
         undoActiveSection = wordApplication.UndoRecord
         undoActiveSection.StartCustomRecord(Common.GET_STARTED)
 
-        Dim paragraphCount As Integer = activeDoc.Paragraphs.Count
 
         'Start Font scaling
         Dim scaleWorker As ScaleFontSizeWorker = New ScaleFontSizeWorker()
@@ -646,7 +635,6 @@ PROC_ERR:
     End Sub
 
     Public Sub applyPageSizeAndPageMargin(ByVal pageSize As String)
-        Dim pageSizeToPageMarginMap As Dictionary(Of String, PageMargin) = PageMarginParser.pageSizeToPageMarginMap
         Dim pageMargin As PageMargin
         Dim wordApplication As Microsoft.Office.Interop.Word.Application
         Dim templateName, oldPageSize As String
@@ -799,7 +787,7 @@ PROC_ERR:
         ' This is the full attached template name; getDropCapDistance reduces it to the template
         ' name itself.
         templateName = activeDoc.AttachedTemplate.Name
-        font = getFontStyle(activeDoc.AttachedTemplate.Name)
+        font = getDropCapFontName(activeDoc.AttachedTemplate.Name)
         With selection.Paragraphs(1).DropCap
             .Enable()
             .Position = Microsoft.Office.Interop.Word.WdDropPosition.wdDropNormal
@@ -827,8 +815,6 @@ PROC_ERR:
     Public Sub insertSeparator()
         Dim atEndOfDocument As Boolean
         Dim asciiCode As Integer
-        Dim protectionType As Boolean
-        Dim allowFormatting As Boolean
         Dim undoActiveSection As UndoRecord
         Dim wordApplication As Microsoft.Office.Interop.Word.Application
 
@@ -946,8 +932,8 @@ PROC_ERR:
     ''' with the join string, and the same applies to book titles. Example: paragraphs Author "A",
     ''' Author "B", Body, Author "C" give "A", the join string, then "B"; "C" is ignored.
     ''' </summary>
-    Public Sub getHeaderAndFooterText(ByRef authorName As String, ByRef bookTitle As String, ByRef startPageNumber As Integer, ByRef startSectionNumber As Integer, ByRef pageNumberStartOccurenceFound As Boolean)
-        Dim defaultHeaderText As String = ""
+    Public Sub getHeaderAndFooterText(ByRef authorName As String, ByRef bookTitle As String, ByRef startPageNumber As Integer, ByRef startSectionNumber As Integer, ByRef pageNumberStartOccurrenceFound As Boolean)
+        Dim previousParagraphStyle As String = ""
         Dim paragraphStyle As String
         Dim defaultHeaderBuilt As Boolean = False
         Dim bookHeaderBuilt As Boolean = False
@@ -963,14 +949,14 @@ PROC_ERR:
             End If
 
             paragraphStyle = paraStyle.NameLocal.ToString()
-            ' defaultHeaderText holds the previous paragraph's style. An author paragraph is
+            ' previousParagraphStyle holds the previous paragraph's style. An author paragraph is
             ' joined only when no name exists yet or the paragraph follows another author
             ' paragraph. Otherwise the name is marked complete.
             If (paragraphStyle = StyleConstants.KAUTHOR_NAME) Then 'Author name is prefixed to Book name
                 If Not (defaultHeaderBuilt) Then
                     'Header is built partially if header contains partial style 
                     'or if the header contains more than 1 parts after the same style is merged
-                    If (authorName = "" Or defaultHeaderText = paragraphStyle) Then
+                    If (authorName = "" Or previousParagraphStyle = paragraphStyle) Then
                         Dim paraRange As Range = para.Range()
                         authorName = KindleAddInUtility.getConcatenatedString(authorName, paraRange.Text.Trim(), Common.AUTHOR_NAME_HEADER_JOIN_STRING)
                     Else
@@ -979,7 +965,7 @@ PROC_ERR:
                 End If
             ElseIf (paragraphStyle = StyleConstants.KBOOK_TITLE) Then
                 If Not (bookHeaderBuilt) Then
-                    If (bookTitle = "" Or defaultHeaderText = paragraphStyle) Then
+                    If (bookTitle = "" Or previousParagraphStyle = paragraphStyle) Then
                         Dim paraRange As Range = para.Range()
                         bookTitle = KindleAddInUtility.getConcatenatedString(bookTitle, paraRange.Text.Trim(), Common.BOOK_TITLE_HEADER_JOIN_STRING)
                     Else
@@ -987,8 +973,8 @@ PROC_ERR:
                     End If
                 End If
             ElseIf (paragraphStyle = StyleConstants.KPAGE_TITLE Or paragraphStyle = StyleConstants.KCHAPTER_TITLE) Then
-                If Not (pageNumberStartOccurenceFound) Then
-                    pageNumberStartOccurenceFound = True
+                If Not (pageNumberStartOccurrenceFound) Then
+                    pageNumberStartOccurrenceFound = True
                     Dim paraRange As Range = para.Range()
                     ' Information makes Word lay out pages up to this point. The values are the
                     ' section and page where the first page or chapter title ends.
@@ -1000,22 +986,22 @@ PROC_ERR:
             ' The scan stops at the first author or title paragraph seen after both names and the
             ' start page are known.
             If (authorName <> "" And bookTitle <> "") Then
-                If (pageNumberStartOccurenceFound) Then
+                If (pageNumberStartOccurrenceFound) Then
                     If (paragraphStyle = StyleConstants.KBOOK_TITLE Or paragraphStyle = StyleConstants.KAUTHOR_NAME) Then
                         Exit For
                     End If
                 End If
             End If
-            defaultHeaderText = paragraphStyle
+            previousParagraphStyle = paragraphStyle
         Next
         Exit Sub
     End Sub
 
     ''' <summary>
     ''' Finds the section and page of the first page or chapter title. If
-    ''' pageNumberStartOccurenceFound is already True on entry, the outputs are left unchanged.
+    ''' pageNumberStartOccurrenceFound is already True on entry, the outputs are left unchanged.
     ''' </summary>
-    Public Sub getFooterFirstOccurence(ByRef startPageNumber As Integer, ByRef startSectionNumber As Integer, ByRef pageNumberStartOccurenceFound As Boolean)
+    Public Sub getFooterFirstOccurrence(ByRef startPageNumber As Integer, ByRef startSectionNumber As Integer, ByRef pageNumberStartOccurrenceFound As Boolean)
         Dim doc As Document = KindleAddInUtility.GetActiveDocument()
         Dim paragraphStyle As String
 
@@ -1028,8 +1014,8 @@ PROC_ERR:
 
             paragraphStyle = paraStyle.NameLocal.ToString()
             If (paragraphStyle = StyleConstants.KPAGE_TITLE Or paragraphStyle = StyleConstants.KCHAPTER_TITLE) Then
-                If Not (pageNumberStartOccurenceFound) Then
-                    pageNumberStartOccurenceFound = True
+                If Not (pageNumberStartOccurrenceFound) Then
+                    pageNumberStartOccurrenceFound = True
                     Dim paraRange As Range = para.Range()
                     startSectionNumber = paraRange.Information(WdInformation.wdActiveEndSectionNumber)
                     startPageNumber = paraRange.Information(WdInformation.wdActiveEndPageNumber)
@@ -1105,8 +1091,8 @@ PROC_ERR:
     End Function
 
     Public Function checkStartPageStyleForHeaderAndFooterExistence() As Boolean
-        Dim doesPageTitleExist As Boolean = KindleAddInUtility.checkStyleExistence(StyleConstants.KCHAPTER_TITLE)
-        Dim doesChapterTitleExist As Boolean = KindleAddInUtility.checkStyleExistence(StyleConstants.KPAGE_TITLE)
+        Dim doesChapterTitleExist As Boolean = KindleAddInUtility.checkStyleExistence(StyleConstants.KCHAPTER_TITLE)
+        Dim doesPageTitleExist As Boolean = KindleAddInUtility.checkStyleExistence(StyleConstants.KPAGE_TITLE)
         ' Fails only when neither title style is present.
         If (Not doesPageTitleExist And Not doesChapterTitleExist) Then
             MsgBox(Common.NO_TITLE_PAGE_FOUND_FOR_FOOTER)
@@ -1123,7 +1109,6 @@ PROC_ERR:
         Dim doc As Document = KindleAddInUtility.GetActiveDocument()
         Dim hasOverrides As Boolean = False
         Dim objFont As Word.Font
-        Dim objFontDefaultStyle As Word.Font
         Dim para As Word.Paragraph
         Dim prf As Word.ParagraphFormat
         Dim rng As Word.Range
@@ -1352,8 +1337,8 @@ PROC_ERR:
         End If
         Dim authorName As String = "", bookTitle As String = ""
         Dim startPageNumber As Integer = 1, startSectionNumber As Integer = 1
-        Dim pageNumberStartOccurenceFound As Boolean = False
-        getHeaderAndFooterText(authorName, bookTitle, startPageNumber, startSectionNumber, pageNumberStartOccurenceFound)
+        Dim pageNumberStartOccurrenceFound As Boolean = False
+        getHeaderAndFooterText(authorName, bookTitle, startPageNumber, startSectionNumber, pageNumberStartOccurrenceFound)
 
         Dim wordApplication As Microsoft.Office.Interop.Word.Application = KindleAddInUtility.GetApplicationObject()
         Dim undoActiveSection As UndoRecord = wordApplication.UndoRecord
@@ -1387,8 +1372,8 @@ PROC_ERR:
             Exit Sub
         End If
         Dim startPageNumber As Integer = 1, startSectionNumber As Integer = 1
-        Dim pageNumberStartOccurenceFound As Boolean = False
-        getFooterFirstOccurence(startPageNumber, startSectionNumber, pageNumberStartOccurenceFound)
+        Dim pageNumberStartOccurrenceFound As Boolean = False
+        getFooterFirstOccurrence(startPageNumber, startSectionNumber, pageNumberStartOccurrenceFound)
 
         Dim wordApplication As Microsoft.Office.Interop.Word.Application = KindleAddInUtility.GetApplicationObject()
         Dim undoActiveSection As UndoRecord = wordApplication.UndoRecord

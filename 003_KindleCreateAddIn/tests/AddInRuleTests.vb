@@ -141,10 +141,10 @@ Public Class AddInRuleTests
         Assert.True(found)
         Assert.Equal({3, 2}, {page, section})
         page = 0 : section = 0 : found = False
-        Macros.getFooterFirstOccurence(page, section, found)
+        Macros.getFooterFirstOccurrence(page, section, found)
         Assert.Equal({3, 2}, {page, section})
         found = True : page = 9
-        Macros.getFooterFirstOccurence(page, section, found)
+        Macros.getFooterFirstOccurrence(page, section, found)
         Assert.Equal(9, page)
     End Sub
 
