@@ -9,19 +9,19 @@ Imports System.Threading
 ''' </summary>
 Public Class FileUploadManager
 
-    Private Shared ReadOnly m_uploadsFolder = IO.Path.Combine(KindleAddInUtility.getProgramFolder(), Common.UPLOADS_FOLDER)
+    Private Shared ReadOnly m_uploadsFolder As String = IO.Path.Combine(KindleAddInUtility.getProgramFolder(), Common.UPLOADS_FOLDER)
     Private Shared ReadOnly m_contentTypeHeaderName As String = "X-Content-Type"
     Private Shared ReadOnly m_deviceTypeHeaderName As String = "X-DeviceType"
-    Private Shared ReadOnly m_DSNHeaderName = "X-DSN"
-    Private Shared ReadOnly m_DETUrlSuffix = "/logs?key="
-    Private Shared ReadOnly m_DETDSNSuffix = "&dsn="
-    Private Shared ReadOnly m_DETDeviceSuffix = "&device-type="
-    Private Shared ReadOnly m_DETFormatSuffix = "&format="
-    Private Shared ReadOnly m_DETformatValue = "CrashReport"
-    Private Shared ReadOnly m_contentTypeHeaderValue = "application/octet-stream"
-    Private Shared ReadOnly m_contentType = "Text/Plain"
-    Private Shared ReadOnly m_requestMethod = "POST"
-    Private Shared ReadOnly m_requestTimeOut = 2 * 60 * 1000
+    Private Shared ReadOnly m_DSNHeaderName As String = "X-DSN"
+    Private Shared ReadOnly m_DETUrlSuffix As String = "/logs?key="
+    Private Shared ReadOnly m_DETDSNSuffix As String = "&dsn="
+    Private Shared ReadOnly m_DETDeviceSuffix As String = "&device-type="
+    Private Shared ReadOnly m_DETFormatSuffix As String = "&format="
+    Private Shared ReadOnly m_DETformatValue As String = "CrashReport"
+    Private Shared ReadOnly m_contentTypeHeaderValue As String = "application/octet-stream"
+    Private Shared ReadOnly m_contentType As String = "Text/Plain"
+    Private Shared ReadOnly m_requestMethod As String = "POST"
+    Private Shared ReadOnly m_requestTimeOut As Integer = 2 * 60 * 1000
     Private Shared LOG As KCALogger = LoggerInstance.getLogger()
     ''' <summary>
     ''' Creates the folder before any queue or upload call touches it. CreateDirectory does nothing
@@ -57,10 +57,10 @@ Public Class FileUploadManager
         Dim uri As String
         ' The file name is the key, giving host +
         ' "/logs?key=report.txt&dsn=...&device-type=...&format=CrashReport".
-        uri = Common.DET_HOST + "/logs?key=" + fileName
-        uri = uri + ("&dsn=" + Common.DET_DSN_NAME)
-        uri = uri + ("&device-type=" + Common.DET_DEVICE_TYPE)
-        uri = uri + ("&format=" + m_DETformatValue)
+        uri = Common.DET_HOST + m_DETUrlSuffix + fileName
+        uri = uri + (m_DETDSNSuffix + Common.DET_DSN_NAME)
+        uri = uri + (m_DETDeviceSuffix + Common.DET_DEVICE_TYPE)
+        uri = uri + (m_DETFormatSuffix + m_DETformatValue)
         Return uri
     End Function
 
@@ -107,7 +107,7 @@ Public Class FileUploadManager
                 ThreadPool.RegisterWaitForSingleObject(result.AsyncWaitHandle, New WaitOrTimerCallback(AddressOf TimeoutCallback), request, m_requestTimeOut, True)
 
                 ' The callback stores the response; wait for it (or the timeout) before reading it.
-                SpinWait.SpinUntil(Function() Volatile.Read(state.response) IsNot Nothing, CInt(m_requestTimeOut))
+                SpinWait.SpinUntil(Function() Volatile.Read(state.response) IsNot Nothing, m_requestTimeOut)
                 response = state.response
                 If response.StatusCode <> HttpStatusCode.OK Then
                     MetricManager.logMetric(New Metric("File-upload-failure"))

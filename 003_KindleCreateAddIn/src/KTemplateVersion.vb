@@ -42,7 +42,7 @@ Public Class KTemplateVersion
         End If
         '
         '   find if the name matches the format and pick the value of version from 3rd group
-        '   ^ and $ characters are also part of regex string to avowed partial match 
+        '   ^ and $ characters are also part of regex string to avoid a partial match 
         '   ^(KINDLE_TEMPLATE_BASE_NAME)-([1-9]+\.?[1-9]+x[1-9]+\.?[1-9]+)-([0-9]+\.[0-9]+)$ 
         '
         '   1ST GROUP - value of template - see REGEX_TEMPLATE_BASE_NAME_PATTERN

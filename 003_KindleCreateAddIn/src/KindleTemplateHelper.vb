@@ -30,8 +30,8 @@ Public Class KindleTemplateHelper
             ' If the parser returns Nothing, the For Each below throws and the map stays empty.
             Dim templates As List(Of KTemplate) = JsonParser.getObjectFromJsonString(Of List(Of KTemplate))(contents)
 
-            For Each objectiveTemplate As KTemplate In templates
-                _mTemplateMap.Add(objectiveTemplate.TemplateName, objectiveTemplate)
+            For Each template As KTemplate In templates
+                _mTemplateMap.Add(template.TemplateName, template)
             Next
 
         Catch ex As Exception
@@ -52,8 +52,7 @@ Public Class KindleTemplateHelper
     Public Shared Function getTemplatesList() As List(Of KTemplate)
 
         ' create a list of templates
-        Dim templateList As List(Of KTemplate) = _mTemplateMap.Values.ToList()
-        Return templateList
+        Return _mTemplateMap.Values.ToList()
 
     End Function
 
@@ -173,7 +172,7 @@ Public Class KindleTemplateHelper
         End If
         '
         '   find if the name matches the format and pick the value of template from 1st group
-        '   ^ and $ characters are also part of regex string to avowed partial match 
+        '   ^ and $ characters are also part of regex string to avoid a partial match 
         '   ^(KINDLE_TEMPLATE_BASE_NAME)-([1-9]+\.?[1-9]+x[1-9]+\.?[1-9]+)-([0-9]+\.[0-9]+)$
         '
         '   1ST GROUP - value of template - see REGEX_TEMPLATE_BASE_NAME_PATTERN
@@ -202,7 +201,7 @@ Public Class KindleTemplateHelper
         End If
         '
         '   find if the name matches the format and pick the value of page size from 2nd group
-        '   ^ and $ characters are also part of regex string to avowed partial match 
+        '   ^ and $ characters are also part of regex string to avoid a partial match 
         '   ^(KINDLE_TEMPLATE_BASE_NAME)-([1-9]+\.?[1-9]+x[1-9]+\.?[1-9]+)-([0-9]+\.[0-9]+)$ 
         '
         '   1ST GROUP - value of template - see REGEX_TEMPLATE_BASE_NAME_PATTERN

@@ -71,7 +71,7 @@ Partial Public Class ScaleFontSizeWorker
 
         doc.Content.Select()
         Dim selection As Microsoft.Office.Interop.Word.Selection = KindleAddInUtility.GetSelection()
-        Dim font1 As Microsoft.Office.Interop.Word.Font = selection.Font
+        Dim selectionFont As Microsoft.Office.Interop.Word.Font = selection.Font
 
         If (maxFontSize < Common.FONT_SIZE) Then
             Dim smallerFont As Single = KindleAddInUtility.getLargestFontSizeSmallerThanKey(maxFontSize)
@@ -82,19 +82,17 @@ Partial Public Class ScaleFontSizeWorker
             While (increaseFontSizeBy > 0)
                 completedWork = completedWork + 1
                 backgroundWorker.ReportProgress(completedWork)
-                font1.Grow()
+                selectionFont.Grow()
                 increaseFontSizeBy = increaseFontSizeBy - 1
             End While
         ElseIf (maxFontSize > Common.FONT_SIZE) Then
             Dim largerFont As Single = KindleAddInUtility.getSmallestFontSizeGreaterThanKey(maxFontSize)
-            Dim currentFontSize = Array.IndexOf(Common.SUPPORTED_FONT_SIZE, Common.FONT_SIZE)
-
             Dim decreaseFontSizeBy As Integer = Array.IndexOf(Common.SUPPORTED_FONT_SIZE, largerFont) -
              Array.IndexOf(Common.SUPPORTED_FONT_SIZE, Common.FONT_SIZE)
             While (decreaseFontSizeBy > 0)
                 completedWork = completedWork + 1
                 backgroundWorker.ReportProgress(completedWork)
-                font1.Shrink()
+                selectionFont.Shrink()
                 decreaseFontSizeBy = decreaseFontSizeBy - 1
             End While
         End If

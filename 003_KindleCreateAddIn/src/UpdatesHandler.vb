@@ -37,13 +37,13 @@ Public Class UpdatesHandler
     End Class
 
     'Define members
-    Private Shared WithEvents WebClient As New WebClient
+    Private Shared WithEvents downloadClient As New WebClient
     Dim WithEvents updateTimer As Windows.Forms.Timer
-    Private Shared temporarayDownloadFilePath As String
+    Private Shared temporaryDownloadFilePath As String
     Private Shared UpdateInfoJsonObj As UpdateInfoJson
     Private Shared availableVersionObj As UpdateInfoJson
     Private Shared existingVersion As String = KindleAddInUtility.getCurrentVersion()
-    Private Shared availableVersion = Nothing
+    Private Shared availableVersion As String = Nothing
     Private Shared LOG As KCALogger = LoggerInstance.getLogger()
 
     Public Shared Sub promptForUpdateIfAvailable()
@@ -61,7 +61,7 @@ Public Class UpdatesHandler
 
         LOG.logInfo("Checking for Updates")
         'Get the json string from the updates service
-        If WebClient.IsBusy Then
+        If downloadClient.IsBusy Then
             Exit Sub
         End If
         Dim resultJson As String = KindleAddInUtility.SendRequest(New Uri(Common.UPDATES_JSON_URL), Common.UPDATES_JSON_CONTENT_TYPE, Common.UPDATES_JSON_METHOD)
@@ -105,11 +105,11 @@ Public Class UpdatesHandler
         LOG.logInfo("Downloading new update")
 
         Try
-            temporarayDownloadFilePath = System.IO.Path.GetTempFileName()
+            temporaryDownloadFilePath = System.IO.Path.GetTempFileName()
             ' The client is shared, so a handler from an earlier download is taken off first.
-            RemoveHandler WebClient.DownloadFileCompleted, AddressOf DownloadFileCompleted
-            AddHandler WebClient.DownloadFileCompleted, AddressOf DownloadFileCompleted
-            WebClient.DownloadFileAsync(New Uri(UpdateInfoJsonObj.Url), temporarayDownloadFilePath)
+            RemoveHandler downloadClient.DownloadFileCompleted, AddressOf DownloadFileCompleted
+            AddHandler downloadClient.DownloadFileCompleted, AddressOf DownloadFileCompleted
+            downloadClient.DownloadFileAsync(New Uri(UpdateInfoJsonObj.Url), temporaryDownloadFilePath)
         Catch ex As Exception
             MetricManager.logMetric(New Metric("Download-update-failed", "", ""))
             LOG.logError("Exception occured during download of update", ex)
@@ -164,14 +164,14 @@ Public Class UpdatesHandler
             IO.File.Delete(availableFile)
         End If
 
-        'Also delete any other verionjson file
+        'Also delete any other version json file
         If IO.File.Exists(mappingFile) Then
             IO.File.Delete(mappingFile)
         End If
 
         'Copy the file to a different location
-        FileIO.FileSystem.CopyFile(temporarayDownloadFilePath, availableFile)
-        IO.File.Delete(temporarayDownloadFilePath)
+        FileIO.FileSystem.CopyFile(temporaryDownloadFilePath, availableFile)
+        IO.File.Delete(temporaryDownloadFilePath)
 
         'Also store the download file mapping information
         System.IO.File.WriteAllText(mappingFile, JsonParser.serializeObjectToString(UpdateInfoJsonObj))
