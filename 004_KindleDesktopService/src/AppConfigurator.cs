@@ -16,8 +16,8 @@ namespace KindleDesktopService
     {
         private static AppData appData = AppContext.getAppData();
 
-        private static KindleDesktopService.ServiceCore.ServiceLogger LOG = KindleDesktopService.ServiceCore.LoggerInstance.getLogger();
-        private static System.Collections.Generic.List<KindleDesktopService.Models.AppModel> m_AppModelList;
+        private static ServiceLogger LOG = LoggerInstance.getLogger();
+        private static List<AppModel> m_AppModelList;
 
         private static void createEndpoints(AppModel appModel)
         {
@@ -64,10 +64,10 @@ namespace KindleDesktopService
             appModelPlaceholder.AppId = appData.ServiceId;
             BackgroundWorker bgWorker = new BackgroundWorker(appModelPlaceholder);
             #region Service level initializations
-            Timer m_uploadsTimer;
+            Timer uploadsTimer;
             // Start background thread for uploading service level logs
-            m_uploadsTimer = TimerThreadPool.getTimerThread(86400000);
-            m_uploadsTimer.Elapsed += delegate(object sender, ElapsedEventArgs e) { m_uploadsTimer_Elapsed(sender, e, Constants.SERVICE_LOGS_FILE, bgWorker); };
+            uploadsTimer = TimerThreadPool.getTimerThread(86400000);
+            uploadsTimer.Elapsed += delegate(object sender, ElapsedEventArgs e) { uploadsTimer_Elapsed(sender, e, Constants.SERVICE_LOGS_FILE, bgWorker); };
             #endregion
 
             m_AppModelList = new List<AppModel>();
@@ -85,9 +85,9 @@ namespace KindleDesktopService
             string[] configFilePathList = Directory.GetFiles(AppConfig.SERVICE_CONFIG_FOLDER);
             // Each config file holds one AppModel; a file that cannot be read or parsed stops
             // Initialize for the rest.
-            foreach (string eachConfigTypePath in configFilePathList)
+            foreach (string configFilePath in configFilePathList)
             {
-                string jsonString = File.ReadAllText(eachConfigTypePath);
+                string jsonString = File.ReadAllText(configFilePath);
                 AppModel appModel = KindleServiceUtility.deserializeJsonString<AppModel>(jsonString);
                 m_AppModelList.Add(appModel);
 
@@ -116,12 +116,12 @@ namespace KindleDesktopService
             }
             foreach (PeriodicFileUploadModel uploadFileConfig in uploadFilesConfig)
             {
-                Timer m_uploadsTimer;
+                Timer uploadsTimer;
                 // Start background thread for uploading files
-                m_uploadsTimer = TimerThreadPool.getTimerThread((uploadFileConfig.Interval));
+                uploadsTimer = TimerThreadPool.getTimerThread(uploadFileConfig.Interval);
                 // Each delegate captures its own uploadFileConfig, so each timer uploads its own
                 // path.
-                m_uploadsTimer.Elapsed += delegate (object sender, ElapsedEventArgs e) { m_uploadsTimer_Elapsed(sender, e, uploadFileConfig.FilePath, bgWorker); };
+                uploadsTimer.Elapsed += delegate (object sender, ElapsedEventArgs e) { uploadsTimer_Elapsed(sender, e, uploadFileConfig.FilePath, bgWorker); };
                 LOG.logInfo("Started timer thread for upload " + appModel.AppName);
                 MetricsProcessor.logMetric(new Metric("Upload-triggered-" + appModel.AppName, appModel.AppName, ""));
             }
@@ -130,7 +130,7 @@ namespace KindleDesktopService
         /// <summary>
         /// Environment variables in the configured path are expanded each time the timer fires.
         /// </summary>
-        private static void m_uploadsTimer_Elapsed(object sender, ElapsedEventArgs e, string filePath, BackgroundWorker bg)
+        private static void uploadsTimer_Elapsed(object sender, ElapsedEventArgs e, string filePath, BackgroundWorker bg)
         {
             bg.uploadFile(Environment.ExpandEnvironmentVariables(filePath));
         }

@@ -12,9 +12,9 @@ namespace KindleDesktopService
     /// </summary>
     public class AppData
     {
-        private static KindleDesktopService.ServiceCore.ServiceLogger LOG = KindleDesktopService.ServiceCore.LoggerInstance.getLogger();
+        private static ServiceLogger LOG = LoggerInstance.getLogger();
         private string m_serviceId;
-        private static readonly string APPDATA_FILE = Path.Combine(KindleDesktopService.AppConfig.SERVICE_ROOT_FOLDER, "appdata.dat");
+        private static readonly string APPDATA_FILE = Path.Combine(AppConfig.SERVICE_ROOT_FOLDER, "appdata.dat");
 
         [DataMember]
         public string ServiceId
@@ -37,8 +37,8 @@ namespace KindleDesktopService
         {
             if (File.Exists(APPDATA_FILE))
             {
-                AppData objData = KindleServiceUtility.deserializeJsonString<AppData>(File.ReadAllText(APPDATA_FILE));
-                this.ServiceId = objData.ServiceId;
+                AppData stored = KindleServiceUtility.deserializeJsonString<AppData>(File.ReadAllText(APPDATA_FILE));
+                this.ServiceId = stored.ServiceId;
             }
             else
             {
@@ -55,8 +55,7 @@ namespace KindleDesktopService
         {
             try
             {
-                string serviceInfoString = KindleServiceUtility.serializeObjectToString<AppData>(this);
-                File.WriteAllText(APPDATA_FILE, serviceInfoString);
+                File.WriteAllText(APPDATA_FILE, KindleServiceUtility.serializeObjectToString<AppData>(this));
             }
             catch (Exception)
             {

@@ -33,11 +33,11 @@ namespace KindleDesktopService
             {
                 try
                 {
-                    string uploadFilePrefix = getUploadFileprefix();
+                    string uploadFileName = getUploadFilePrefix();
                     // A random file name makes each moved name unique, e.g. "App_id_1.0_k3f2x0qa.log",
                     // so repeated moves do not clash. Unlike a temp file name, it leaves no file behind.
-                    uploadFilePrefix += Path.GetFileNameWithoutExtension(Path.GetRandomFileName()) + Path.GetExtension(filePath);
-                    File.Move(filePath, Path.Combine(di.FullName, uploadFilePrefix));
+                    uploadFileName += Path.GetFileNameWithoutExtension(Path.GetRandomFileName()) + Path.GetExtension(filePath);
+                    File.Move(filePath, Path.Combine(di.FullName, uploadFileName));
                 }
                 catch (Exception e)
                 {
@@ -54,15 +54,14 @@ namespace KindleDesktopService
         /// <summary>
         /// Joins name, id and version with "_" and adds a trailing "_", e.g. "App_id_1.0_".
         /// </summary>
-        private string getUploadFileprefix()
+        private string getUploadFilePrefix()
         {
             if (m_appModel == null)
             {
                 return String.Empty;
             }
             string[] arr = new string[] { m_appModel.AppName, m_appModel.getAppId(), m_appModel.getAppVersion(), "" };
-            string filePrefix = String.Join("_", arr);
-            return filePrefix;
+            return String.Join("_", arr);
         }
     }
 }

@@ -14,10 +14,10 @@ namespace KindleDesktopService
 
         private CustomAssemblyModel m_customAssemblyModel;    
 
-        public CustomBackgroundWorker(CustomAssemblyModel customAsseemblyModel, AppModel appModel)
+        public CustomBackgroundWorker(CustomAssemblyModel customAssemblyModel, AppModel appModel)
         {
             m_appModel = appModel;
-            m_customAssemblyModel = customAsseemblyModel;
+            m_customAssemblyModel = customAssemblyModel;
         }
 
         public void configureBackgroundWorker()
@@ -25,12 +25,12 @@ namespace KindleDesktopService
             // The path is expanded and written back to the model before loading.
             m_customAssemblyModel.AssemblyPath = Environment.ExpandEnvironmentVariables(m_customAssemblyModel.AssemblyPath);
             Assembly assembly = Assembly.LoadFile(m_customAssemblyModel.AssemblyPath);
-            Type mytype = assembly.GetType(m_customAssemblyModel.ClassType);
+            Type type = assembly.GetType(m_customAssemblyModel.ClassType);
             // The method is found by name only, and it is invoked as static with one string
             // argument.
-            MethodInfo method = mytype.GetMethod(m_customAssemblyModel.MethodName);
-            System.Timers.Timer m_timerObj = TimerThreadPool.getTimerThread((long)(m_customAssemblyModel.ActionInterval));
-            m_timerObj.Elapsed += delegate (object sender, ElapsedEventArgs e) { timer_Elapsed(sender, e, method); };
+            MethodInfo method = type.GetMethod(m_customAssemblyModel.MethodName);
+            System.Timers.Timer timer = TimerThreadPool.getTimerThread(m_customAssemblyModel.ActionInterval);
+            timer.Elapsed += delegate (object sender, ElapsedEventArgs e) { timer_Elapsed(sender, e, method); };
         }
 
         private void timer_Elapsed(object sender, ElapsedEventArgs e, MethodInfo method)

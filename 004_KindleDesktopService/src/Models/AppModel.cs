@@ -50,7 +50,7 @@ namespace KindleDesktopService.Models
 
         private RegistryConfig m_registryConfig;
         private List<PeriodicFileUploadModel> m_uploadFilesData;
-        private List<CustomAssemblyModel> m_customBackgroundWorkers;
+        private List<CustomAssemblyModel> m_customAssemblies;
 
         [DataMember(IsRequired = true)]
         public string AppName
@@ -69,8 +69,8 @@ namespace KindleDesktopService.Models
         [DataMember()]
         public List<CustomAssemblyModel> CustomAssemblies
         {
-            get { return this.m_customBackgroundWorkers; }
-            set { this.m_customBackgroundWorkers = value; }
+            get { return this.m_customAssemblies; }
+            set { this.m_customAssemblies = value; }
         }
         
         [DataMember()]

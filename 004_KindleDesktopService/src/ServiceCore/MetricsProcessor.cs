@@ -12,9 +12,9 @@ namespace KindleDesktopService.ServiceCore
     /// </summary>
     class MetricsProcessor
     {
-        private static KindleDesktopService.ServiceCore.ServiceLogger LOG = KindleDesktopService.ServiceCore.LoggerInstance.getLogger();
+        private static ServiceLogger LOG = LoggerInstance.getLogger();
         // encrypt key for metrics description
-        private static int kFirsKey = 115;
+        private static int kFirstKey = 115;
         private static int kSecondKey = 107;
 
         private static AppData appData = KindleDesktopService.AppContext.getAppData();
@@ -57,7 +57,7 @@ namespace KindleDesktopService.ServiceCore
             string obfuscatedString = "";
             for (int i = 0; i < text.Length; i++)
             {
-                char c = (char)(swapBits((char)(swapBits(text[i]) ^ kFirsKey)) ^ kSecondKey);
+                char c = (char)(swapBits((char)(swapBits(text[i]) ^ kFirstKey)) ^ kSecondKey);
                 obfuscatedString += c;
             }
             return obfuscatedString;
@@ -68,7 +68,7 @@ namespace KindleDesktopService.ServiceCore
             string text = "";
             for (int i = 0; i < obfuscatedString.Length; i++)
             {
-                char c = swapBits((char)(swapBits((char)(obfuscatedString[i] ^ kSecondKey)) ^ kFirsKey));
+                char c = swapBits((char)(swapBits((char)(obfuscatedString[i] ^ kSecondKey)) ^ kFirstKey));
                 text += c;
             }
             return text;
@@ -95,16 +95,15 @@ namespace KindleDesktopService.ServiceCore
             {
                 return;
             }
-            string serviceUrl = getMetricsString();
-            if (string.IsNullOrEmpty(serviceUrl))
+            string metricsString = getMetricsString();
+            if (string.IsNullOrEmpty(metricsString))
             {
                 return;
             }
-            string url = MetricsConstants.METRICS_URL;
-            Uri findBookDetailsUri = new Uri(url + serviceUrl);
+            Uri metricsUri = new Uri(MetricsConstants.METRICS_URL + metricsString);
             try
             {
-                KindleServiceUtility.SendRequest(findBookDetailsUri, "application/json", WebRequestMethods.Http.Get);
+                KindleServiceUtility.SendRequest(metricsUri, "application/json", WebRequestMethods.Http.Get);
             }
             catch (Exception e)
             {

@@ -20,7 +20,7 @@ namespace KindleDesktopService.ServiceCore
         /// </summary>
         public void logInfo(string msg, params object[] args)
         {
-            m_Logger.Info(getLogMesssage(msg, args));
+            m_Logger.Info(getLogMessage(msg, args));
         }
 
         /// <summary>
@@ -28,13 +28,13 @@ namespace KindleDesktopService.ServiceCore
         /// </summary>
         public void logWarn(string msg, params object[] args)
         {
-            m_Logger.Warn(getLogMesssage(msg, args));
+            m_Logger.Warn(getLogMessage(msg, args));
         }
 
         // log debug messages into service log file
         public void logDebug(string msg, params object[] args)
         {
-            m_Logger.Debug(getLogMesssage(msg, args));
+            m_Logger.Debug(getLogMessage(msg, args));
         }
 
         /// <summary>
@@ -42,14 +42,14 @@ namespace KindleDesktopService.ServiceCore
         /// </summary>
         public void logError(string msg, params object[] args)
         {
-            m_Logger.Error(getLogMesssage(msg, args));
+            m_Logger.Error(getLogMessage(msg, args));
         }
 
         /// <summary>
         /// Appends each non-null argument after a comma, e.g. ("Upload failed", "x") gives "Upload
         /// failed, x". A non-string argument is written as its ToString.
         /// </summary>
-        private string getLogMesssage(string msg, params object[] args)
+        private string getLogMessage(string msg, params object[] args)
         {
             string message = msg;
             if (args != null)
