@@ -153,7 +153,7 @@ Public Class KindleAddInUtility
     End Function
 
     Public Shared Sub closeAllDocuments()
-        Dim application As Object = GetApplicationObject()
+        Dim application As Word.Application = GetApplicationObject()
         With application
             ' Each close shrinks the collection, so index 1 always refers to the next open
             ' document. Each close prompts the user to save changes.
@@ -294,8 +294,8 @@ Public Class KindleAddInUtility
         End If
         ' Width and height are in inches. For example, with 72 points per inch, 432 by 648 points
         ' gives "6x9". Fractional sizes such as "5.5x8.5" use the current culture's number format.
-        Dim docWidth As Object = doc.PageSetup.PageWidth / NUMBER_OF_POINTS_IN_AN_INCH
-        Dim docHeight As Object = doc.PageSetup.PageHeight / NUMBER_OF_POINTS_IN_AN_INCH
+        Dim docWidth As Double = doc.PageSetup.PageWidth / NUMBER_OF_POINTS_IN_AN_INCH
+        Dim docHeight As Double = doc.PageSetup.PageHeight / NUMBER_OF_POINTS_IN_AN_INCH
         pageSize = docWidth & "x" & docHeight
         Return pageSize
     End Function

@@ -565,7 +565,7 @@ PROC_ERR:
         Dim gutterValue As Double = KindleAddInUtility.getGutterValue()
 
         ' Handle change of gutter value for the book only in case of Kindle book if user changes it
-        If (Not (doc.PageSetup.Gutter = gutterValue) AndAlso Kindle_Tab.getIsKindleBook() = True) Then
+        If (Not (doc.PageSetup.Gutter = gutterValue) AndAlso Kindle_Tab.getIsKindleBook()) Then
             If (isAlertNeeded) Then
                 MsgBox(Common.GUTTER_CHANGE_MESSAGE)
             End If

@@ -72,7 +72,7 @@ Public Class RandomFeedbackForm
         ' The width is set to the text width, then capped by MaximumSize with height 0 (no height
         ' limit). AutoSize then grows the label only downward, so longer text wraps instead of
         ' widening.
-        m_titleTextLabel.Width = CInt(FormControlUtility.getWidthFromString(m_titleTextLabel))
+        m_titleTextLabel.Width = FormControlUtility.getWidthFromString(m_titleTextLabel)
         m_titleTextLabel.MaximumSize = New Size(m_titleTextLabel.Width, 0)
         m_titleTextLabel.AutoSize = True
         ' The title panel is at least as wide as the form, and wider if the title plus padding
@@ -102,7 +102,7 @@ Public Class RandomFeedbackForm
         m_laterButton.Height = CInt(FormControlUtility.getHeightFromString(m_laterButton) + verticalGap)
         m_yesButton.Height = CInt(FormControlUtility.getHeightFromString(m_yesButton) + verticalGap)
 
-        m_doNotAskTextLabel.Width = CInt(FormControlUtility.getWidthFromString(m_doNotAskTextLabel))
+        m_doNotAskTextLabel.Width = FormControlUtility.getWidthFromString(m_doNotAskTextLabel)
         m_doNotAskTextLabel.MaximumSize = New Size(m_doNotAskTextLabel.Width, 0)
         m_doNotAskTextLabel.AutoSize = True
     End Sub

@@ -36,10 +36,10 @@ Public NotInheritable Class ThisAddIn
         LOG.logInfo("Closing Session")
         ' The rating prompt appears only when feedback is enabled and its scheduled time has
         ' passed. The feedback window follows only if the rating form asks for it.
-        If appData.FeedbackEnabled = True AndAlso Now >= appData.NextFeedbackPopup Then
+        If appData.FeedbackEnabled AndAlso Now >= appData.NextFeedbackPopup Then
             Dim l_ratingWindow As New RandomFeedbackForm(New RandomFeedbackConfig)
             l_ratingWindow.displayWindow()
-            If l_ratingWindow.ShowUserFeedback = True Then
+            If l_ratingWindow.ShowUserFeedback Then
                 Dim l_userFeedbackWindow As New UserFeedbackWindow(New UserFeedbackConfig)
                 l_userFeedbackWindow.displayWindow()
             End If

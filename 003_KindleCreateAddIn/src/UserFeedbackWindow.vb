@@ -293,7 +293,7 @@ Partial Public Class UserFeedbackWindow
         content = content + Uri.EscapeDataString(FHandler.Comments) + "%0D%0D"
         content = String.Format(Common.FEEDBACK_MESSAGE, content)
         subject = Common.FEEDBACK_SUBJECT & " " & KindleAddInUtility.getCurrentVersion()
-        Dim body As Object = content + "%0D%0D Application-Id: " & KindleAddInUtility.GetAppID()
+        Dim body As String = content + "%0D%0D Application-Id: " & KindleAddInUtility.GetAppID()
         Process.Start(Common.FEEDBACK_MAIL_ID & "?subject=" & subject & "&body=" & body)
         ' Opening the email also sends the feedback and turns off the prompt, just as Submit does.
         prepareDataToSend()
