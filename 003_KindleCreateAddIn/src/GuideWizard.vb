@@ -142,7 +142,7 @@ Public Class GuideWizard
         ' Button width is the text width plus HorizontalPadding percent of the navigation panel
         ' width.
         m_navigateBtn.Width = FormControlUtility.getWidthFromString(m_navigateBtn) + KindleAddInUtility.getPercentValue(m_FormProperties.HorizontalPadding, m_navigationPanel.Width)
-        m_navigateBtn.Height = KindleAddInUtility.getPercentValue(CSng(m_FormProperties.NavButtonHeight), m_navigationPanel.Height)
+        m_navigateBtn.Height = KindleAddInUtility.getPercentValue(m_FormProperties.NavButtonHeight, m_navigationPanel.Height)
         m_cancelNavigationBtn.Width = FormControlUtility.getWidthFromString(m_cancelNavigationBtn) + KindleAddInUtility.getPercentValue(m_FormProperties.HorizontalPadding, m_navigationPanel.Width)
         m_cancelNavigationBtn.Height = m_navigateBtn.Height
 
@@ -237,7 +237,7 @@ Public Class GuideWizard
 
         ' The gap is a percentage of the content panel height. For example, 4% of 500 gives 20 px,
         ' and titles start at twice that, 40.
-        Dim verticalGap As Double = KindleAddInUtility.getPercentValue(CSng(m_FormProperties.VerticalGap), m_parentContentPanel.Height)
+        Dim verticalGap As Double = KindleAddInUtility.getPercentValue(m_FormProperties.VerticalGap, m_parentContentPanel.Height)
 
         For index = 0 To m_panelTitleLabels.Count - 1
             FormControlUtility.horizontalCenterAlign(m_panelTitleLabels(index), m_contentChildren(index))

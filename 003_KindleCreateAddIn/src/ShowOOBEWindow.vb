@@ -22,9 +22,9 @@ Public Class ShowOOBEWindow
         m_cancelNavigationBtn.Text = m_OOBEConfig.CancelButtonText
 
         'Adds tabs for each title in left
-        For Each GuideTitles As String In m_OOBEConfig.ContentTitles
+        For Each guideTitle As String In m_OOBEConfig.ContentTitles
             Dim UIControl As New Button
-            UIControl.Text = GuideTitles
+            UIControl.Text = guideTitle
             m_tabButtons.Add(UIControl)
         Next
 
@@ -35,9 +35,9 @@ Public Class ShowOOBEWindow
         Next
 
         'Adds panel title labels in details panel
-        For Each GuideTitles As String In m_OOBEConfig.PanelTitles
+        For Each guideTitle As String In m_OOBEConfig.PanelTitles
             Dim UIControl As New Label
-            UIControl.Text = GuideTitles
+            UIControl.Text = guideTitle
             m_panelTitleLabels.Add(UIControl)
         Next
 
