@@ -1,6 +1,7 @@
 namespace KindleDesktopService
 {
     using KindleDesktopService.Models;
+    using KindleDesktopService.ServiceCore;
     using System;
     using System.IO;
 
@@ -11,7 +12,7 @@ namespace KindleDesktopService
     {
         private static AppData appData = AppContext.getAppData();
 
-        private static KindleDesktopService.ServiceCore.ServiceLogger LOG = KindleDesktopService.ServiceCore.LoggerInstance.getLogger();
+        private static ServiceLogger LOG = LoggerInstance.getLogger();
 
         private AppModel m_appModel;
 
@@ -47,7 +48,7 @@ namespace KindleDesktopService
             // Files left from earlier failed uploads are sent again here along with the new one.
             if (KindleServiceUtility.isOnline())
             {
-                KindleDesktopService.ServiceCore.FileUploader.uploadFilesInDirectory(di.FullName);
+                FileUploader.uploadFilesInDirectory(di.FullName);
             }
         }
 

@@ -1,6 +1,7 @@
 namespace KindleDesktopService
 {
     using KindleDesktopService.Models;
+    using KindleDesktopService.ServiceCore;
     using System;
     using System.Reflection;
     using System.Timers;
@@ -47,7 +48,7 @@ namespace KindleDesktopService
             // result.
             if (m_customAssemblyModel.ServiceAction.Equals(CustomAssemblyModel.SERVICE_ACTION.METRIC))
             {
-                KindleDesktopService.ServiceCore.MetricsProcessor.logMetric(new KindleDesktopService.ServiceCore.Metric(assemblyDetails, Convert.ToString(functionCallResult), ""));
+                MetricsProcessor.logMetric(new Metric(assemblyDetails, Convert.ToString(functionCallResult), ""));
             }
         }
     }

@@ -8,7 +8,7 @@ namespace KindleDesktopService.ServiceCore
     /// </summary>
     class MetricsConstants
     {
-        public static readonly string METRICS_DB_PATH = Path.Combine(KindleDesktopService.AppConfig.SERVICE_ROOT_FOLDER, "KindleDesktopService.db");
+        public static readonly string METRICS_DB_PATH = Path.Combine(AppConfig.SERVICE_ROOT_FOLDER, "KindleDesktopService.db");
         public static readonly string DB_CREATE_STRING = "Data Source=" + METRICS_DB_PATH + ";Version=3;";
 
         public static readonly string TABLE_NAME = "M_T";
